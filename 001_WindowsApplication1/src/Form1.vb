@@ -23,8 +23,7 @@ Public Class Form1
 
         Dim appdir As String
         Dim par As String
-        appdir = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
-        appdir = Mid(appdir, 7)
+        appdir = Application.StartupPath
         par = appdir & "\playcdall.bat " & driveletter.Text
         ' Shell with Wait=True blocks until the script exits, so the form is hidden for as long as
         ' the script runs.
@@ -89,8 +88,7 @@ done:
         Dim fieldArray As String()
 
         Dim dir As String
-        dir = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
-        dir = Mid(dir, 7)
+        dir = Application.StartupPath
         dir = dir & "\playlist"
         Using fd As OpenFileDialog = New OpenFileDialog()
             fd.InitialDirectory = dir
@@ -162,8 +160,7 @@ done:
         End If
         Dim appdir As String
         Dim par As String
-        appdir = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
-        appdir = Mid(appdir, 7)
+        appdir = Application.StartupPath
         par = appdir & "\ripallcd.bat " & driveletter.Text
         Me.Visible() = False
 
@@ -230,8 +227,7 @@ done:
         End If
         Dim appdir As String
         Dim par As String
-        appdir = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
-        appdir = Mid(appdir, 7)
+        appdir = Application.StartupPath
         ' Only the first track is ripped while blocking, so playback can start quickly.
         par = appdir & "\ripfirsttrack.bat " & driveletter.Text
         Me.Visible() = False
@@ -293,8 +289,7 @@ done:
 
     Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
         Dim dir As String
-        dir = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
-        dir = Mid(dir, 7)
+        dir = Application.StartupPath
         Dim fbd As FolderBrowserDialog = New FolderBrowserDialog()
         With fbd
             .RootFolder = Environment.SpecialFolder.MyComputer
@@ -366,8 +361,7 @@ done:
 
     Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
         Dim dir As String
-        dir = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
-        dir = Mid(dir, 7)
+        dir = Application.StartupPath
         Using fd As OpenFileDialog = New OpenFileDialog()
             fd.Filter = "All files (*.*)|*.*"
             fd.Title = "Select File"
@@ -390,8 +384,7 @@ done:
         Dim myStream As Stream
         Dim saveFileDialog1 As New SaveFileDialog()
         Dim dir As String
-        dir = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
-        dir = Mid(dir, 7)
+        dir = Application.StartupPath
         dir = dir & "\playlist"
         With saveFileDialog1
             .InitialDirectory = dir
@@ -420,8 +413,7 @@ done:
     Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button11.Click
         Dim dir As String
         Dim par As String
-        dir = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
-        dir = Mid(dir, 7)
+        dir = Application.StartupPath
         par = "notepad " & """" & dir & "\readme.txt"""
         ' Wait=True blocks the form until Notepad is closed.
         Dim Handle As Integer = Shell(par, AppWinStyle.NormalFocus, True)
@@ -531,8 +523,7 @@ done:
             MsgBox("Please select one file to play")
             Exit Sub
         End If
-        appdir = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
-        appdir = Mid(appdir, 7)
+        appdir = Application.StartupPath
         item = playlist.SelectedItem
 
         Me.Visible() = False

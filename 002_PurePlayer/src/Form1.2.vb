@@ -15,11 +15,7 @@ Partial Public Class Form1
         Dim myProcess As Process
         Dim myProcesses() As Process
 
-        Dim path As String = System.IO.Path.GetDirectoryName( _
-        System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
-        ' CodeBase is a URI, so GetDirectoryName gives "file:\C:\App"; dropping the first six
-        ' characters leaves "C:\App", the folder that holds delmy.bat.
-        path = Mid(path, 7)
+        Dim path As String = Application.StartupPath
 
 
         Me.b = False
@@ -87,9 +83,7 @@ Or myProcess.ProcessName = "mppdec *32" Or myProcess.ProcessName = "mppdec.exe" 
         Dim myProcess As Process
         Dim myProcesses() As Process
 
-        Dim path As String = System.IO.Path.GetDirectoryName( _
-        System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
-        path = Mid(path, 7)
+        Dim path As String = Application.StartupPath
 
 
         Me.b = False

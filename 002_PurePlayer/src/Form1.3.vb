@@ -40,11 +40,7 @@ Partial Public Class Form1
             Call Stopplay()
 
 
-            newpath = Path.GetDirectoryName( _
-                System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
-            ' CodeBase is a file URI, so the directory comes back as "file:\C:\..."; dropping the
-            ' first six characters leaves a plain path.
-            newpath = Mid(newpath, 7)
+            newpath = Application.StartupPath
 
             command = newpath & "\ripfirsttrack.bat " & driveletter.Text
             output.Text = "Ripping..."
@@ -210,9 +206,7 @@ Partial Public Class Form1
         Dim counter As Integer = 0
         Dim obj As Object
         Dim newpath As String
-        newpath = Path.GetDirectoryName( _
-            System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
-        newpath = Mid(newpath, 7)
+        newpath = Application.StartupPath
 
         folderpicker = New FolderBrowserDialog
         With folderpicker

@@ -188,8 +188,7 @@ Partial Public Class Form1
     ''' dropped right after being added.
     ''' </summary>
     Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
-        Dim currentDir As String = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
-        currentDir = Mid(currentDir, 7)
+        Dim currentDir As String = Application.StartupPath
         Using myopenfiledialog As New OpenFileDialog
             myopenfiledialog.Filter = "All files (*.*)|*.*"
             myopenfiledialog.Title = "Select File"
@@ -209,11 +208,8 @@ Partial Public Class Form1
         Dim i As Integer
         Dim currentDir As String
         Dim saveFileDialog1 As New SaveFileDialog()
-        currentDir = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
-        ' Mid from position 7 drops the six-character "file:\" prefix that GetDirectoryName leaves
-        ' on the CodeBase URI. For example, "file:\C:\app" becomes "C:\app", so the dialog opens
-        ' in C:\app\playlist.
-        currentDir = Mid(currentDir, 7) & "\playlist"
+        ' The dialog opens in the "playlist" folder beside the executable.
+        currentDir = Application.StartupPath & "\playlist"
         saveFileDialog1.InitialDirectory = currentDir
         saveFileDialog1.Title = "Specify File"
         saveFileDialog1.Filter = "Pur files (*.pur)|*.pur"
@@ -236,9 +232,9 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button11.Click
-        Dim currentDir As String = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
+        Dim currentDir As String = Application.StartupPath
         ' The quotes keep a path with spaces as a single argument to notepad.
-        currentDir = "notepad " & Chr(34) & Mid(currentDir, 7) & "\readme.txt" & Chr(34)
+        currentDir = "notepad " & Chr(34) & currentDir & "\readme.txt" & Chr(34)
         ' With Wait set to True, this blocks the form until Notepad is closed.
         Dim result As Integer = Shell(currentDir, AppWinStyle.NormalFocus, True)
     End Sub

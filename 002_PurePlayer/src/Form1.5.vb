@@ -11,8 +11,6 @@ Partial Public Class Form1
     Const DBT_DEVICEARRIVAL As Integer = &H8000
     Const DBT_DEVICEREMOVECOMPLETE As Integer = &H8004
 
-    Public Declare Sub mouse_event Lib "user32" (ByVal dwFlags As Long, ByVal dx As Long, ByVal dy As Long, ByVal cButtons As Long, ByVal dwExtraInfo As Long)
-
     Private Sub play()
 
 
@@ -52,8 +50,7 @@ Partial Public Class Form1
         playlist.Refresh()
         reap = 0
         bdtrack = "123"
-        folder = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase())
-        folder = Mid(folder, 7)
+        folder = Application.StartupPath
         fullname = playlist.SelectedItem
         If File.Exists(fullname) = False Then
             If playlist.SelectedIndex < playlist.Items.Count - 1 Then
@@ -364,6 +361,12 @@ out:
 
     End Sub
 
+    Private Sub Button13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button13.Click
+
+        goup()
+
+    End Sub
+
     Private Sub Button16_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button16.Click
 
         godown()
@@ -376,8 +379,7 @@ out:
         Dim cmdline As String
 
         Stopplay()
-        folder = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase())
-        folder = Mid(folder, 7)
+        folder = Application.StartupPath
 
 
         'Delete Temp
@@ -577,8 +579,7 @@ out:
         Dim ext As String
         Dim home As String
 
-        folder = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase())
-        folder = Mid(folder, 7)
+        folder = Application.StartupPath
 
         howmanysel = playlist.SelectedItems.Count
         ' Converting needs at least two selected entries, and cue sheets are refused with the
@@ -627,8 +628,7 @@ out:
         Dim shortname As String
         Dim folder As String
         Dim newname As String
-        folder = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase())
-        folder = Mid(folder, 7)
+        folder = Application.StartupPath
 
 
         ' An empty input returns an empty command.
@@ -685,8 +685,7 @@ out:
 
         repeatall.Checked = False
         b = True
-        folder = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase())
-        folder = Mid(folder, 7)
+        folder = Application.StartupPath
 
 
         to_wav()

@@ -19,10 +19,7 @@ Partial Public Class Form1
         Dim targetAfter As String
         Dim execpath As String
 
-        execpath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
-        ' CodeBase is a file URI, so the directory still starts with "file:\"; dropping six
-        ' characters leaves a plain path, e.g. "file:\C:\App" becomes "C:\App".
-        execpath = Mid(execpath, 7)
+        execpath = Application.StartupPath
 
         Dim sctr As Integer, i As Integer
         sctr = playlist.SelectedItems.Count
@@ -244,8 +241,7 @@ quitting1:
 
         b = True
 
-        execpath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
-        execpath = Mid(execpath, 7)
+        execpath = Application.StartupPath
 
         Dim sctr As Integer, i As Integer
         sctr = playlist.SelectedItems.Count
@@ -446,8 +442,7 @@ quitting:
         Dim c, c1 As String
         Dim execpath As String
 
-        execpath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
-        execpath = Mid(execpath, 7)
+        execpath = Application.StartupPath
 
         If input = "" Then
             recodeflac = ""

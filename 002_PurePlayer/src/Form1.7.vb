@@ -20,8 +20,7 @@ Partial Public Class Form1
         repeatall.Checked = False
         b = True
 
-        initwav = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
-        initwav = Mid(initwav, 7)
+        initwav = Application.StartupPath
 
         selecttrack = playlist.SelectedItems.Count
         If selecttrack = 0 Then
@@ -180,8 +179,7 @@ Partial Public Class Form1
         Dim newfilename As String
 
 
-        tempdirinfo = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
-        tempdirinfo = Mid(tempdirinfo, 7)
+        tempdirinfo = Application.StartupPath
 
         If input = "" Then
             Return ""
@@ -225,8 +223,7 @@ Partial Public Class Form1
         Dim initwav As String
         repeatall.Checked = False
         b = True
-        initwav = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
-        initwav = Mid(initwav, 7)
+        initwav = Application.StartupPath
 
         cuesplit()
         playlist.ClearSelected()
@@ -267,8 +264,7 @@ Partial Public Class Form1
 
 
         counttrack = 0
-        initwav = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
-        initwav = Mid(initwav, 7)
+        initwav = Application.StartupPath
 
         itrackend = playlist.SelectedItems.Count
 
@@ -474,8 +470,7 @@ notoverwrite:
         Dim init As String
 
         counttrack = 0
-        init = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
-        init = Mid(init, 7)
+        init = Application.StartupPath
 
         dialog = New FolderBrowserDialog()
         With dialog

@@ -126,10 +126,7 @@ Partial Public Class Form1
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim mydir As String
         Dim batbdel As String
-        mydir = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
-        ' GetDirectoryName leaves a "file:\" prefix from the CodeBase URI; dropping the first 6
-        ' characters leaves a plain local path.
-        mydir = Mid(mydir, 7)
+        mydir = Application.StartupPath
 
         ' This lets the form's KeyDown handle shortcut keys even while a child control has focus.
         Me.KeyPreview = True
@@ -214,8 +211,7 @@ Partial Public Class Form1
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         Dim mydir, line As String
         Dim fields() As String
-        mydir = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
-        mydir = Mid(mydir, 7)
+        mydir = Application.StartupPath
         ' Saved playlists are expected in a "playlist" folder beside the executable.
         mydir = mydir + "\playlist"
         Using openFileDialog1 As New OpenFileDialog()
