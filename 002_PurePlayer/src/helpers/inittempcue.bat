@@ -1,0 +1,1 @@
+deltempcue.bat

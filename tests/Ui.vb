@@ -1,0 +1,92 @@
+Imports System.Collections.Generic
+Imports System.Diagnostics
+Imports System.IO
+Imports System.Linq
+Imports System.Reflection
+Imports System.Windows.Forms
+
+''' <summary>
+''' Helpers for both parts' tests: a working folder, audio made with sox, and a user's answers to
+''' the dialogs that a click opens.
+''' </summary>
+Public Module Ui
+
+    ''' <summary>A new empty working folder, made current (the stand-in disc "e:" lies in it).</summary>
+    Public Function WorkDir() As String
+        Dim d = Path.Combine(Path.GetTempPath(), "pp-" & Guid.NewGuid().ToString("N").Substring(0, 8))
+        Directory.CreateDirectory(d)
+        Directory.SetCurrentDirectory(d)
+        Return d
+    End Function
+
+    ''' <summary>Makes a tone of the given seconds with sox; the format follows the extension.</summary>
+    Public Function Tone(file As String, Optional seconds As Double = 0.5) As String
+        Directory.CreateDirectory(Path.GetDirectoryName(Path.GetFullPath(file)))
+        Run("sox", "-n -r 44100 -c 2 -b 16 """ & file & """ synth " & seconds.ToString(Globalization.CultureInfo.InvariantCulture) & " sine 440")
+        Return Path.GetFullPath(file)
+    End Function
+
+    ''' <summary>A stand-in disc: the folder "e:" in the working folder with one WAV a track.</summary>
+    Public Sub Disc(tracks As Integer, Optional seconds As Double = 0.5)
+        For i = 1 To tracks
+            Tone("e:/Track" & i.ToString("00") & ".wav", seconds)
+            File.Move("e:/Track" & i.ToString("00") & ".wav", "e:/Track" & i.ToString("00") & ".cda")
+        Next
+    End Sub
+
+    Public Function Run(exe As String, args As String) As String
+        Dim p = Process.Start(New ProcessStartInfo(exe, args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim o = p.StandardOutput.ReadToEnd()
+        p.WaitForExit()
+        Return o
+    End Function
+
+    ''' <summary>Shows the form as the program does, so that its Load runs.</summary>
+    Public Function Shown(Of T As Form)(f As T) As T
+        f.Show()
+        Application.DoEvents()
+        Return f
+    End Function
+
+    ''' <summary>
+    ''' Runs a click. Each modal dialog that it opens is answered by the next of the answers (a
+    ''' message box without one gets OK pressed); returns each dialog's message, or its title.
+    ''' </summary>
+    Public Function Answer(click As Action, ParamArray answers() As Action(Of Form)) As List(Of String)
+        Dim said As New List(Of String)
+        Dim t As New Timer With {.Interval = 300}
+        AddHandler t.Tick, Sub()
+                               Dim d = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Modal)
+                               If d Is Nothing OrElse said.Count > 0 AndAlso d.Tag Is said Then Return
+                               d.Tag = said
+                               Dim text = d.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                               said.Add(If(text Is Nothing, d.Text, CStr(text.GetValue(d))))
+                               If said.Count <= answers.Length Then answers(said.Count - 1)(d) Else Press(d, "OK")
+                           End Sub
+        t.Start()
+        Try
+            click()
+        Finally
+            t.Stop()
+        End Try
+        Return said
+    End Function
+
+    ''' <summary>Clicks the dialog's button that has this text.</summary>
+    Public Sub Press(d As Form, text As String)
+        Controls(d).OfType(Of Button)().First(Function(b) b.Text = text).PerformClick()
+    End Sub
+
+    ''' <summary>Types into the focused box of the dialog under Xvfb, as a user does, and presses Enter.</summary>
+    Public Function Typed(text As String) As Action(Of Form)
+        Return Sub(d)
+                   Run("xdotool", "type --delay 15 """ & text & """")
+                   Run("xdotool", "key Return")
+               End Sub
+    End Function
+
+    Public Function Controls(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(Controls(x)))
+    End Function
+
+End Module
