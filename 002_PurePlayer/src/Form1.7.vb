@@ -232,7 +232,6 @@ Partial Public Class Form1
         If tempdirinfo.Exists And b Then
             Shell("explorer " & initwav & "\tempcue", AppWinStyle.NormalFocus)
         End If
-        output.Text = "Done"
         repeatall.Checked = True
 
     End Sub
@@ -402,7 +401,7 @@ Partial Public Class Form1
             Stopplay()
             Exit Sub
         End If
-        initpath = initwav & "\delmy.bat " & initwav & "\tempcue\tmp.*"""
+        initpath = initwav & "\delmy.bat """ & initwav & "\tempcue\tmp.*"""
         If Not showcmd.Checked Then
             Shell(initpath, AppWinStyle.Hide, True)
         Else
