@@ -240,10 +240,12 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click
-        ' Remove takes the first selected item, which also drops it from SelectedItems, so the
-        ' loop ends once nothing is selected.
+        ' The last selected entry goes first, which also drops it from SelectedItems, so the
+        ' loop ends once nothing is selected. Going from the bottom keeps the entries still
+        ' selected where they were (Mono's ListBox does not move the selection of the entries
+        ' below a removed one, so removing the first selected entry unselected or misselected them).
         Do While playlist.SelectedItems.Count > 0
-            playlist.Items.Remove(playlist.SelectedItem)
+            playlist.Items.RemoveAt(playlist.SelectedIndices(playlist.SelectedIndices.Count - 1))
         Loop
         playlist.Refresh()
     End Sub

@@ -34,7 +34,7 @@ Public Class ConvertTests
         Return False
     End Function
 
-    Private Shared Function Entries(f As PurePlayer.Form1) As String()
+    Friend Shared Function Entries(f As PurePlayer.Form1) As String()
         Return f.playlist.Items.Cast(Of String)().ToArray()
     End Function
 
