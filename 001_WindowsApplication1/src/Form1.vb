@@ -338,9 +338,7 @@ done:
                 playlist.Items.Remove(playlist.SelectedItem)
                 playlist.Refresh()
 
-            End If
-
-            If playitem Like "*.cda" Or playitem Like "*.Cda" Or playitem Like "*.cDa" Or playitem Like "*.cdA" Or playitem Like "*.CDa" Or playitem Like "*.cDA" Or playitem Like "*.CdA" Or playitem Like "*.CDA" Or _
+            ElseIf playitem Like "*.cda" Or playitem Like "*.Cda" Or playitem Like "*.cDa" Or playitem Like "*.cdA" Or playitem Like "*.CDa" Or playitem Like "*.cDA" Or playitem Like "*.CdA" Or playitem Like "*.CDA" Or _
             playitem Like "*.wav" Or playitem Like "*.Wav" Or playitem Like "*.wAv" Or playitem Like "*.waV" Or playitem Like "*.WAv" Or playitem Like "*.wAV" Or playitem Like "*.WaV" Or playitem Like "*.WAV" Or _
             playitem Like "*.mp3" Or playitem Like "*.Mp3" Or playitem Like "*.mP3" Or playitem Like "*.MP3" Or playitem Like "*.mP3" Or playitem Like "*.Mp3" Or _
             playitem Like "*.ape" Or playitem Like "*.Ape" Or playitem Like "*.aPe" Or playitem Like "*.apE" Or playitem Like "*.APe" Or playitem Like "*.aPE" Or playitem Like "*.ApE" Or playitem Like "*.APE" Or _
