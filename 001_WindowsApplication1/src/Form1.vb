@@ -593,6 +593,7 @@ done:
                     SelectedIndex = SelectedIndex + 1
                 End If
 
+                istart = Date.Now.Hour & Date.Now.Minute & Date.Now.Second
                 If istart - iend <= 1 Then
                     Me.Visible() = True
                     Exit Sub
