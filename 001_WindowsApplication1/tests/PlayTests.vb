@@ -1,4 +1,5 @@
 Imports System.Collections.Generic
+Imports System.Diagnostics
 Imports System.IO
 Imports System.Linq
 Imports System.Reflection
@@ -14,10 +15,11 @@ Public Module Player
     ''' folder's script (pureplayer.bat by default) and gives back its arguments, in order. A
     ''' process counts once two looks found it running (not a fork on its way to another command,
     ''' not a try that failed at once). When the stopAt-th counts, the watcher raises the hidden
-    ''' Stop button's Click (the UI thread is blocked playing).
+    ''' Stop button's Click (the UI thread is blocked playing), and every 30 s anyway, so that a
+    ''' broken job fails instead of playing on.
     ''' </summary>
     Public Function Played(f As WindowsApplication1.Form1, click As Action, Optional script As String = "pureplayer.bat", Optional stopAt As Integer = 0) As List(Of String)
-        Dim cmd = Path.Combine(Application.StartupPath, script) & " ", looks As New Dictionary(Of String, Integer), seen As New List(Of String), done = False
+        Dim cmd = Path.Combine(Application.StartupPath, script) & " ", looks As New Dictionary(Of String, Integer), seen As New List(Of String), done = False, clock = Stopwatch.StartNew()
         Dim watcher As New Thread(Sub()
                                       Do Until done
                                           For Each l In Ui.Run("pgrep", "-af """ & cmd & """").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
@@ -27,6 +29,7 @@ Public Module Player
                                               seen.Add(l.Substring(l.IndexOf(cmd) + cmd.Length))
                                               If seen.Count = stopAt Then Stopped(f)
                                           Next
+                                          If clock.Elapsed.TotalSeconds > 30 Then Stopped(f) : clock.Restart()
                                           Thread.Sleep(50)
                                       Loop
                                   End Sub)

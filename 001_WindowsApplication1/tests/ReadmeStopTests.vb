@@ -12,7 +12,7 @@ Public Class ReadmeStopTests
         Using f = Ui.Shown(New WindowsApplication1.Form1())
             Dim shown As String = Nothing
             Dim user As New Thread(Sub()
-                                       Dim w = Ui.Run("xdotool", "search --sync --name readme.txt").Trim()
+                                       Dim w = Ui.Run("timeout", "10 xdotool search --sync --name readme.txt").Trim()
                                        shown = Ui.Run("pgrep", "-af xmessage")
                                        Ui.Run("xdotool", "windowfocus --sync " & w & " key Return")
                                    End Sub)
