@@ -117,7 +117,8 @@ Partial Public Class Form1
         Next
 
         check_playlist()
-        ' This assumes the list still has at least one entry after check_playlist().
+        ' if no file is left to play, exit from play arg sub
+        If playlist.Items.Count = 0 Then Exit Sub
         playlist.SelectedIndex = 0
         Me.Visible = True
         play()
