@@ -402,7 +402,7 @@ Partial Public Class Form1
             Stopplay()
             Exit Sub
         End If
-        initpath = initwav & "\delmy.bat " & initwav & "\tempcue\tmp.*"""
+        initpath = initwav & "\delmy.bat """ & initwav & "\tempcue\tmp.*"""
         If Not showcmd.Checked Then
             Shell(initpath, AppWinStyle.Hide, True)
         Else
