@@ -95,6 +95,8 @@ Partial Public Class Form1
 
             dirinfo = New DirectoryInfo(newpath & "\temp\")
             files = dirinfo.GetFiles()
+            ' Sorted by name, the order in which Windows lists them, so track order is kept.
+            Array.Sort(files, Function(x, y) String.CompareOrdinal(x.Name, y.Name))
             For Each file In files
                 playlist.Items.Add(file.FullName)
             Next
@@ -174,6 +176,7 @@ Partial Public Class Form1
 
                 ' remove files that have completed
                 files = dirinfo.GetFiles()
+                Array.Sort(files, Function(x, y) String.CompareOrdinal(x.Name, y.Name))
                 ' The list is rebuilt from the temp folder, so it holds only the files still
                 ' there.
                 playlist.Items.Clear()
