@@ -1,0 +1,149 @@
+Imports System.Diagnostics
+Imports System.IO
+Imports System.Linq
+Imports System.Windows.Forms
+Imports Xunit
+
+Public Class PlayTests
+
+    <Fact>
+    Public Sub StartPlaysTheGivenAudioFilesInSortedOrder()
+        Ui.WorkDir()
+        Ui.Tone("b.wav")
+        Ui.Tone("a.flac")
+        File.WriteAllText("x.txt", "not audio")
+        Dim start = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/start"))
+        Dim program = Process.Start(New ProcessStartInfo(start, "002 b.wav x.txt a.flac") With {.UseShellExecute = False})
+        Dim seen As New List(Of String())
+        Try
+            Dim clock = Stopwatch.StartNew()
+            While Playing.Players(seen).Distinct().Count() < 2 And clock.Elapsed.TotalSeconds < 30
+                seen.AddRange(Playing.Running().Where(Function(a) Not seen.Any(Function(s) s(0) = a(0) And s(1) = a(1))))
+                Threading.Thread.Sleep(100)
+            End While
+        Finally
+            program.Kill()
+            For Each p In Playing.Running()
+                Ui.Run("kill", p(0))
+            Next
+        End Try
+        Assert.Equal({"a.flac", "b.wav"}, Playing.Players(seen).Distinct())
+        Assert.Equal({"a.flac", "b.wav"}, seen.Where(Function(a) a(2).EndsWith("/pureplayer.bat")).Select(Function(a) a(3)))
+    End Sub
+
+    <Fact>
+    Public Sub PlayPlaysTheSelectedEntryThenTheOnesAfterIt()
+        Ui.WorkDir()
+        Using f = Playing.Listed(Ui.Shown(New PurePlayer.Form1()), Ui.Tone("a.wav"), Ui.Tone("b.mp3"), Ui.Tone("c.ogg"))
+            f.playlist.SelectedIndex = 1
+            Dim seen = Playing.Started(f, AddressOf f.Button3.PerformClick)
+            Assert.Equal({"b.mp3", "c.ogg"}, Playing.Players(seen).Select(AddressOf Path.GetFileName))
+            Assert.Equal("Stopped", f.output.Text)
+            Assert.Equal("PurePlayer", f.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DoubleClickAndEnterPlayTheSelection()
+        Ui.WorkDir()
+        Using f = Playing.Listed(Ui.Shown(New PurePlayer.Form1()), Ui.Tone("a.wav"), Ui.Tone("b.wav"))
+            f.playlist.SelectedIndex = 1
+            Dim clicked = Playing.Started(f, Sub() Playing.Raise(f.playlist, "OnDoubleClick", EventArgs.Empty))
+            f.playlist.ClearSelected()
+            f.playlist.SelectedIndex = 0
+            Dim entered = Playing.Started(f, Sub() Playing.Key(f, Keys.Enter), 1)
+            Assert.Equal({"b.wav"}, Playing.Players(clicked).Select(AddressOf Path.GetFileName))
+            Assert.Equal({"a.wav"}, Playing.Players(entered).Select(AddressOf Path.GetFileName))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PlayWithoutOneSelectedEntryAsksForOne()
+        Ui.WorkDir()
+        Using f = Playing.Listed(Ui.Shown(New PurePlayer.Form1()), Ui.Tone("a.wav"))
+            Dim said = Ui.Answer(AddressOf f.Button3.PerformClick)
+            Assert.Equal({"Please select one file to play"}, said)
+            Assert.Empty(Playing.Running())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BadTypeIsSkippedAndAnAccentedNamePlaysThroughItsBdCopy()
+        Ui.WorkDir()
+        File.WriteAllText("x.txt", "not audio")
+        Using f = Playing.Listed(Ui.Shown(New PurePlayer.Form1()), Path.GetFullPath("x.txt"), Ui.Tone("Café.wav"))
+            f.playlist.SelectedIndex = 0
+            Dim seen = Playing.Started(f, AddressOf f.Button3.PerformClick)
+            Dim copy = Application.StartupPath & "/bd.wav"
+            Assert.Equal({copy}, Playing.Players(seen))
+            Assert.False(File.Exists(copy))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WasapiBoxPassesOneAndShowCmdStillPlays()
+        Ui.WorkDir()
+        Using f = Playing.Listed(Ui.Shown(New PurePlayer.Form1()), Ui.Tone("a.flac"))
+            f.usewasapi.Checked = True
+            f.showcmd.Checked = True
+            f.playlist.SelectedIndex = 0
+            Dim seen = Playing.Started(f, AddressOf f.Button3.PerformClick)
+            Dim script = seen.Single(Function(a) a(2).EndsWith("/pureplayer.bat"))
+            Assert.Equal({Path.GetFullPath("a.flac"), "1"}, script.Skip(3))
+            Assert.Equal({Path.GetFullPath("a.flac")}, Playing.Players(seen))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StopKeyEndsThePlayerAndThePlaying()
+        Ui.WorkDir()
+        Using f = Playing.Listed(Ui.Shown(New PurePlayer.Form1()), Ui.Tone("a.wav", 5), Ui.Tone("b.wav"))
+            f.playlist.SelectedIndex = 0
+            Dim clock = Stopwatch.StartNew()
+            Dim seen = Playing.Started(f, AddressOf f.Button3.PerformClick, 1, Sub() Playing.Key(f, Keys.S))
+            Assert.True(clock.Elapsed.TotalSeconds < 4)
+            Assert.Equal({"a.wav"}, Playing.Players(seen).Select(AddressOf Path.GetFileName))
+            Assert.Empty(Playing.Running())
+            Assert.Equal("Stopped", f.output.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NextAndPreviousMoveThenPlay()
+        Ui.WorkDir()
+        Using f = Playing.Listed(Ui.Shown(New PurePlayer.Form1()), Ui.Tone("a.wav", 5), Ui.Tone("b.wav", 5), Ui.Tone("c.wav", 5))
+            f.playlist.SelectedIndex = 0
+            Dim n = Playing.Started(f, Sub() Playing.Key(f, Keys.N), 1)
+            Dim pageup = Playing.Started(f, Sub() Playing.Key(f, Keys.PageUp), 1)
+            Dim nextButton = Playing.Started(f, AddressOf f.Button18.PerformClick, 1)
+            Dim previousButton = Playing.Started(f, AddressOf f.Button19.PerformClick, 1)
+            Assert.Equal({"b.wav", "a.wav", "b.wav", "a.wav"},
+                         {n, pageup, nextButton, previousButton}.SelectMany(AddressOf Playing.Players).Select(AddressOf Path.GetFileName))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RepeatOneReplaysRepeatAllWrapsShufflePlaysOnAtRandom()
+        Ui.WorkDir()
+        Using f = Playing.Listed(Ui.Shown(New PurePlayer.Form1()), Ui.Tone("a.wav"), Ui.Tone("b.wav"))
+            f.repeatone.Checked = True
+            f.playlist.SelectedIndex = 0
+            Dim one = Playing.Players(Playing.Started(f, AddressOf f.Button3.PerformClick, 2))
+            f.repeatone.Checked = False
+            f.repeatall.Checked = True
+            f.playlist.ClearSelected()
+            f.playlist.SelectedIndex = 1
+            Dim all = Playing.Players(Playing.Started(f, AddressOf f.Button3.PerformClick, 2))
+            f.repeatall.Checked = False
+            f.shuffle.Checked = True
+            f.playlist.ClearSelected()
+            f.playlist.SelectedIndex = 1
+            Dim shuffled = Playing.Players(Playing.Started(f, AddressOf f.Button3.PerformClick, 2))
+            Assert.Equal({"a.wav", "a.wav"}, one.Select(AddressOf Path.GetFileName))
+            Assert.Equal({"b.wav", "a.wav"}, all.Select(AddressOf Path.GetFileName))
+            Assert.Equal(2, shuffled.Count)
+            Assert.Subset(New HashSet(Of String)(f.playlist.Items.Cast(Of String)()), New HashSet(Of String)(shuffled))
+        End Using
+    End Sub
+
+End Class
