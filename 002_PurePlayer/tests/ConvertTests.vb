@@ -11,7 +11,6 @@ Public Class ConvertTests
     ''' <summary>The window with a list of files made here, all selected as a user does.</summary>
     Friend Shared Function Player(ParamArray files() As String) As PurePlayer.Form1
         Dim f = Ui.Shown(New PurePlayer.Form1())
-        f.Show()
         For Each x In files
             f.playlist.Items.Add(If(x.EndsWith(".txt") OrElse x.EndsWith(".cue"), Path.GetFullPath(x), Ui.Tone(x, 0.3)))
         Next
@@ -81,6 +80,10 @@ Public Class ConvertTests
             f.playlist.SetSelected(0, True)
             f.splitcue.PerformClick()
             Assert.Equal("Not a cue file", f.output.Text)
+            f.playlist.SetSelected(0, True)
+            f.playlist.SetSelected(1, True)
+            f.splitcue.PerformClick()
+            Assert.Equal("Please select one file", f.output.Text)
             Explorer(Prog & "\tempcue")
             f.playlist.ClearSelected()
             f.playlist.SetSelected(1, True)
@@ -93,16 +96,21 @@ Public Class ConvertTests
     End Sub
 
     <Fact>
-    Public Sub Button1ConvertsTheSelectionToWavAndPlaysFromTheFirst()
+    Public Sub Button1ConvertsTheSelectionToWavAndPlaysItFromTheFirst()
         Ui.WorkDir()
-        Using f = Player("a.flac", "b.ogg", "c.mp3")
+        File.WriteAllText("s.cue", "")
+        Using f = Player("s.cue", "a.flac", "b.ogg", "c.mp3")
             f.playlist.ClearSelected()
-            f.playlist.SetSelected(1, True)
-            Assert.Equal({"Please select at least 2 tracks"}, Ui.Answer(AddressOf f.Button1.PerformClick))
             f.playlist.SetSelected(2, True)
-            Dim t = Prog & "\tempwav\"
-            Assert.Throws(Of FileNotFoundException)(AddressOf f.Button1.PerformClick)
-            Assert.Equal({Path.GetFullPath("a.flac"), t & "b.wav", t & "c.wav"}, Entries(f))
+            Assert.Equal({"Please select at least 2 tracks"}, Ui.Answer(AddressOf f.Button1.PerformClick))
+            f.playlist.SetSelected(0, True)
+            Assert.Equal({"Cue files not allowed"}, Ui.Answer(AddressOf f.Button1.PerformClick))
+            Assert.Equal(0, f.playlist.SelectedItems.Count)
+            f.playlist.SetSelected(2, True)
+            f.playlist.SetSelected(3, True)
+            Dim played = Playing.Players(Playing.Started(f, AddressOf f.Button1.PerformClick))
+            Assert.Equal({Prog & "/tempwav/b.wav", Prog & "/tempwav/c.wav"}, played)
+            Assert.Equal({Prog & "\tempwav\b.wav", Prog & "\tempwav\c.wav"}, Entries(f).Skip(2))
         End Using
     End Sub
 
