@@ -8,11 +8,11 @@ Public Class ConvertTests
 
     Private Shared ReadOnly Prog As String = Application.StartupPath
 
-    ''' <summary>The window with a list of files made here, all selected as a user does.</summary>
+    ''' <summary>The window with a list of tones made here (cue sheets as they are), all selected.</summary>
     Friend Shared Function Player(ParamArray files() As String) As PurePlayer.Form1
         Dim f = Ui.Shown(New PurePlayer.Form1())
         For Each x In files
-            f.playlist.Items.Add(If(x.EndsWith(".txt") OrElse x.EndsWith(".cue"), Path.GetFullPath(x), Ui.Tone(x, 0.3)))
+            f.playlist.Items.Add(If(x.EndsWith(".cue"), Path.GetFullPath(x), Ui.Tone(x, 0.3)))
         Next
         f.selectall.PerformClick()
         Return f
