@@ -418,10 +418,11 @@ done:
     End Sub
 
     Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click
-        ' Remove with SelectedItem takes out the first selected entry. The loop repeats until
-        ' nothing is selected.
+        ' The last selected entry goes first, so the entries still selected stay where they were
+        ' (Mono's ListBox does not move the selection of the entries below a removed one). The
+        ' loop repeats until nothing is selected.
         Do Until playlist.SelectedItems.Count <= 0
-            playlist.Items.Remove(playlist.SelectedItem)
+            playlist.Items.RemoveAt(playlist.SelectedIndices(playlist.SelectedIndices.Count - 1))
         Loop
     End Sub
 

@@ -86,11 +86,12 @@ Public Class ListTests
     End Sub
 
     <Fact>
-    Public Sub RemoveTakesOutTheSelectedEntry()
+    Public Sub RemoveTakesOutTheSelectedEntries()
         Using f = Listed("a.wav", "b.wav", "c.wav", "d.wav")
+            f.playlist.SetSelected(1, True)
             f.playlist.SetSelected(2, True)
             f.Button12.PerformClick()
-            Assert.Equal({"a.wav", "b.wav", "d.wav"}, Items(f))
+            Assert.Equal({"a.wav", "d.wav"}, Items(f))
         End Using
     End Sub
 
