@@ -19,10 +19,15 @@ Public Module Ui
         Return d
     End Function
 
-    ''' <summary>Makes a tone of the given seconds with sox; the format follows the extension.</summary>
+    ''' <summary>
+    ''' Makes a tone of the given seconds with sox; the format follows the extension. sox writes no
+    ''' APE: Debian's jmac compresses its WAV into one.
+    ''' </summary>
     Public Function Tone(file As String, Optional seconds As Double = 0.5) As String
         Directory.CreateDirectory(Path.GetDirectoryName(Path.GetFullPath(file)))
-        Run("sox", "-n -r 44100 -c 2 -b 16 """ & file & """ synth " & seconds.ToString(Globalization.CultureInfo.InvariantCulture) & " sine 440")
+        Dim made = If(file.EndsWith(".ape"), file & ".wav", file)
+        Run("sox", "-n -r 44100 -c 2 -b 16 """ & made & """ synth " & seconds.ToString(Globalization.CultureInfo.InvariantCulture) & " sine 440")
+        If made <> file Then Run("java", "-jar /usr/share/java/jmac.jar c2 """ & made & """ """ & file & """") : IO.File.Delete(made)
         Return Path.GetFullPath(file)
     End Function
 

@@ -65,6 +65,7 @@ Public Class PlayTests
     <Fact>
     Public Sub PlayPlaysTheSelectedEntryAndTheNextOnes()
         Using f = Tones(3)
+            f.playlist.Items(2) = Ui.Tone("t3.ape", 0.3)
             f.playlist.SelectedIndex = 1
             Assert.Equal({f.playlist.Items(1), f.playlist.Items(2)}, Played(f, Sub() f.Button3.PerformClick()))
             Assert.Equal(2, f.playlist.SelectedIndex)

@@ -40,11 +40,11 @@ Public Class ConvertTests
     <Theory, InlineData("wav"), InlineData("flac"), InlineData("mp3")>
     Public Sub ConverterReplacesEachEntryByItsFile(kind As String)
         Ui.WorkDir()
-        Using f = Player("a.flac", "bé.mp3", "c.ogg", "d.wav")
+        Using f = Player("a.flac", "bé.mp3", "c.ogg", "d.wav", "e.ape")
             Dim b = If(kind = "wav", f.towav, If(kind = "flac", f.toflac, f.tomp3))
             b.PerformClick()
             Dim t = Prog & "\tempwav\"
-            Assert.Equal({t & "a." & kind, t & "bd1." & kind, t & "c." & kind, t & "d." & kind}, Entries(f))
+            Assert.Equal({t & "a." & kind, t & "bd1." & kind, t & "c." & kind, t & "d." & kind, t & "e." & kind}, Entries(f))
             For Each x In Entries(f)
                 Assert.Equal(kind, Ui.Run("soxi", "-t """ & x.Replace("\", "/") & """").Trim())
             Next

@@ -34,10 +34,10 @@ Public Class PlayTests
     <Fact>
     Public Sub PlayPlaysTheSelectedEntryThenTheOnesAfterIt()
         Ui.WorkDir()
-        Using f = Playing.Listed(Ui.Shown(New PurePlayer.Form1()), Ui.Tone("a.wav"), Ui.Tone("b.mp3"), Ui.Tone("c.ogg"))
+        Using f = Playing.Listed(Ui.Shown(New PurePlayer.Form1()), Ui.Tone("a.wav"), Ui.Tone("b.mp3"), Ui.Tone("c.ogg"), Ui.Tone("d.ape"))
             f.playlist.SelectedIndex = 1
             Dim seen = Playing.Started(f, AddressOf f.Button3.PerformClick)
-            Assert.Equal({"b.mp3", "c.ogg"}, Playing.Players(seen).Select(AddressOf Path.GetFileName))
+            Assert.Equal({"b.mp3", "c.ogg", "d.wav"}, Playing.Players(seen).Select(AddressOf Path.GetFileName))
             Assert.Equal("Stopped", f.output.Text)
             Assert.Equal("PurePlayer", f.Text)
         End Using
