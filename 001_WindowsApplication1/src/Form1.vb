@@ -176,6 +176,8 @@ done:
 
         Dim di As New IO.DirectoryInfo(appdir & "\temp\")
         Dim aryFi As IO.FileInfo() = di.GetFiles()
+        ' Sorted by name, the order in which Windows lists them, so track order is kept.
+        Array.Sort(aryFi, Function(x, y) String.CompareOrdinal(x.Name, y.Name))
         Dim fi As IO.FileInfo
 
         For Each fi In aryFi
@@ -244,6 +246,8 @@ done:
 
         Dim di As New IO.DirectoryInfo(appdir & "\temp\")
         Dim aryFi As IO.FileInfo() = di.GetFiles()
+        ' Sorted by name, the order in which Windows lists them, so track order is kept.
+        Array.Sort(aryFi, Function(x, y) String.CompareOrdinal(x.Name, y.Name))
         Dim fi As IO.FileInfo
 
 
@@ -275,6 +279,7 @@ done:
             ' The list is rebuilt from the temp folder after each track, so files ripped in the
             ' meantime join the queue. The index "ripped" still counts positions in the old list.
             aryFi = di.GetFiles()
+            Array.Sort(aryFi, Function(x, y) String.CompareOrdinal(x.Name, y.Name))
             playlist.Items.Clear()
             For Each fi In aryFi
                 playlist.Items.Add(fi.FullName)
@@ -298,6 +303,8 @@ done:
             If .ShowDialog() = DialogResult.OK Then
                 Dim di As New IO.DirectoryInfo(.SelectedPath)
                 Dim aryFi As IO.FileInfo() = di.GetFiles()
+                ' Sorted by name, the order in which Windows lists them, so track order is kept.
+                Array.Sort(aryFi, Function(x, y) String.CompareOrdinal(x.Name, y.Name))
                 Dim fi As IO.FileInfo
 
                 For Each fi In aryFi

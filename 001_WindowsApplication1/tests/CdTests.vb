@@ -28,7 +28,7 @@ Public Class CdTests
         Using f = Ui.Shown(New WindowsApplication1.Form1())
             Dim seen = Played(f, Sub() f.Button4.PerformClick(), stopAt:=3)
             Assert.Equal(2, Ripped().Length)
-            Assert.Equal(Ripped(), f.playlist.Items.Cast(Of String)().OrderBy(Function(x) x))
+            Assert.Equal(Ripped(), f.playlist.Items.Cast(Of String)())
             Assert.Equal({f.playlist.Items(0), f.playlist.Items(1), f.playlist.Items(0)}, seen)
         End Using
     End Sub
@@ -40,7 +40,7 @@ Public Class CdTests
         Using f = Ui.Shown(New WindowsApplication1.Form1())
             Played(f, Sub() f.Button5.PerformClick(), stopAt:=2)
             Assert.Equal(3, Ripped().Length)
-            Assert.Equal(Ripped(), f.playlist.Items.Cast(Of String)().OrderBy(Function(x) x))
+            Assert.Equal(Ripped(), f.playlist.Items.Cast(Of String)())
         End Using
     End Sub
 

@@ -32,7 +32,7 @@ Public Class ListTests
         File.WriteAllText(Path.Combine(w, "c.txt"), "")
         Using f = Ui.Shown(New WindowsApplication1.Form1())
             Ui.Answer(Sub() f.Button7.PerformClick(), Sub(d) ChooseFolder(d, w))
-            Assert.Equal({a, b}, Items(f).OrderBy(Function(x) x))
+            Assert.Equal({a, b}, Items(f))
         End Using
     End Sub
 
