@@ -12,6 +12,8 @@ Partial Public Class Form1
     ''' temporary disc track file if one is set, and resets the window title.
     ''' </summary>
     Private Sub Stopplay()
+        ' A process that ends during a scan throws when its name is read (Mono); the scan goes on.
+        On Error Resume Next
         Dim myProcess As Process
         Dim myProcesses() As Process
 
@@ -80,6 +82,8 @@ Or myProcess.ProcessName = "mppdec *32" Or myProcess.ProcessName = "mppdec.exe" 
     ''' decoders and converters running, and it does not touch bdtrack or the window title.
     ''' </summary>
     Private Sub stopjustplay()
+        ' A process that ends during a scan throws when its name is read (Mono); the scan goes on.
+        On Error Resume Next
         Dim myProcess As Process
         Dim myProcesses() As Process
 
@@ -130,6 +134,9 @@ Or myProcess.ProcessName = "flacplay_wasapi *32" Then
     ''' running between two launches still counts as running.
     ''' </summary>
     Private Function checkrunning() As Boolean
+        ' A process that ends during a scan throws when its name is read (Mono). The scan goes on,
+        ' entering the If on that error, so a process counts only when Err is clear.
+        On Error Resume Next
         Dim myProcess As Process
         Dim myProcesses() As Process
         myProcesses = Process.GetProcesses()
@@ -148,7 +155,7 @@ Or myProcess.ProcessName = "flacplay_wasapi" Or myProcess.ProcessName = "flacpla
 Or myProcess.ProcessName = "flacplay *32" Or myProcess.ProcessName = "play *32" Or myProcess.ProcessName = "freaccmd *32" _
 Or myProcess.ProcessName = "ffmpeg *32" Or myProcess.ProcessName = "shntool *32" Or myProcess.ProcessName = "MAC *32" Or myProcess.ProcessName = "flacplay_wasapi *32" Then
 
-                Return True
+                If Err.Number = 0 Then Return True Else Err.Clear()
 
 
             End If
@@ -169,7 +176,7 @@ Or myProcess.ProcessName = "flacplay_wasapi" Or myProcess.ProcessName = "flacpla
 Or myProcess.ProcessName = "flacplay *32" Or myProcess.ProcessName = "play *32" Or myProcess.ProcessName = "freaccmd *32" _
 Or myProcess.ProcessName = "ffmpeg *32" Or myProcess.ProcessName = "shntool *32" Or myProcess.ProcessName = "MAC *32" Or myProcess.ProcessName = "flacplay_wasapi *32" Then
 
-                Return True
+                If Err.Number = 0 Then Return True Else Err.Clear()
 
 
             End If
@@ -189,7 +196,7 @@ Or myProcess.ProcessName = "flacplay_wasapi" Or myProcess.ProcessName = "flacpla
 Or myProcess.ProcessName = "flacplay *32" Or myProcess.ProcessName = "play *32" Or myProcess.ProcessName = "freaccmd *32" _
 Or myProcess.ProcessName = "ffmpeg *32" Or myProcess.ProcessName = "shntool *32" Or myProcess.ProcessName = "MAC *32" Or myProcess.ProcessName = "flacplay_wasapi *32" Then
 
-                Return True
+                If Err.Number = 0 Then Return True Else Err.Clear()
 
 
             End If

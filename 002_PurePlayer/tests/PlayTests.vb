@@ -44,6 +44,21 @@ Public Class PlayTests
     End Sub
 
     <Fact>
+    Public Sub PlayingGoesOnWhileOtherProcessesComeAndGo()
+        Ui.WorkDir()
+        Dim churn = Process.Start("sh", "-c ""while :; do /bin/true; done""")
+        Try
+            Using f = Playing.Listed(Ui.Shown(New PurePlayer.Form1()), Ui.Tone("a.wav"), Ui.Tone("b.wav"))
+                f.playlist.SelectedIndex = 0
+                Dim seen = Playing.Started(f, AddressOf f.Button3.PerformClick)
+                Assert.Equal({"a.wav", "b.wav"}, Playing.Players(seen).Select(AddressOf Path.GetFileName))
+            End Using
+        Finally
+            churn.Kill()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub DoubleClickAndEnterPlayTheSelection()
         Ui.WorkDir()
         Using f = Playing.Listed(Ui.Shown(New PurePlayer.Form1()), Ui.Tone("a.wav"), Ui.Tone("b.wav"))
