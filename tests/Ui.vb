@@ -90,6 +90,23 @@ Public Module Ui
                End Sub
     End Function
 
+    ''' <summary>Opens the folder dialog's tree down to the folder, selects it and presses OK, as a user does.</summary>
+    Public Function Chosen(folder As String) As Action(Of Form)
+        Return Sub(d)
+                   Dim tree = Controls(d).OfType(Of TreeView)().Single()
+                   Dim node = tree.Nodes(0)
+                   node.Expand()
+                   node = node.Nodes.Cast(Of TreeNode)().First(Function(n) CStr(n.Tag) = "/")
+                   For Each part In folder.Split({"/"c}, StringSplitOptions.RemoveEmptyEntries)
+                       node.Expand()
+                       Application.DoEvents()
+                       node = node.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = part)
+                   Next
+                   tree.SelectedNode = node
+                   Press(d, "OK")
+               End Sub
+    End Function
+
     Public Function Controls(c As Control) As IEnumerable(Of Control)
         Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(Controls(x)))
     End Function

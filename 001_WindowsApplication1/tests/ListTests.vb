@@ -31,24 +31,9 @@ Public Class ListTests
         Dim a = Ui.Tone(Path.Combine(w, "a.wav")), b = Ui.Tone(Path.Combine(w, "b.flac"))
         File.WriteAllText(Path.Combine(w, "c.txt"), "")
         Using f = Ui.Shown(New WindowsApplication1.Form1())
-            Ui.Answer(Sub() f.Button7.PerformClick(), Sub(d) ChooseFolder(d, w))
+            Ui.Answer(Sub() f.Button7.PerformClick(), Ui.Chosen(w))
             Assert.Equal({a, b}, Items(f))
         End Using
-    End Sub
-
-    ''' <summary>Opens the tree down to the folder, selects it and presses OK, as a user does.</summary>
-    Private Shared Sub ChooseFolder(d As Form, folder As String)
-        Dim tree = Ui.Controls(d).OfType(Of TreeView)().Single()
-        Dim node = tree.Nodes(0)
-        node.Expand()
-        node = node.Nodes.Cast(Of TreeNode)().First(Function(n) CStr(n.Tag) = "/")
-        For Each part In folder.Split({"/"c}, StringSplitOptions.RemoveEmptyEntries)
-            node.Expand()
-            Application.DoEvents()
-            node = node.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = part)
-        Next
-        tree.SelectedNode = node
-        Ui.Press(d, "OK")
     End Sub
 
     <Fact>

@@ -18,24 +18,6 @@ Public Class PlaylistTests
         Return m
     End Function
 
-    Private Shared Function Real(n As TreeNode) As String
-        Return (CStr(n.GetType().GetProperty("RealPath", BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(n)) & "").TrimEnd("/"c) & "/"
-    End Function
-
-    ''' <summary>Opens the folder dialog's tree node by node down to the folder, selects it, presses OK.</summary>
-    Private Shared Function Chosen(folder As String) As Action(Of Form)
-        Return Sub(d)
-                   Dim tv = Ui.Controls(d).OfType(Of TreeView)().First()
-                   Dim node = tv.Nodes(0)
-                   Do Until Real(node) = folder & "/"
-                       node.Expand()
-                       node = node.Nodes.Cast(Of TreeNode)().First(Function(n) (folder & "/").StartsWith(Real(n)))
-                   Loop
-                   tv.SelectedNode = node
-                   Ui.Press(d, "OK")
-               End Sub
-    End Function
-
     <Fact>
     Public Sub LoadFileAddsASupportedFileAndDropsOthers()
         Dim m = Music()
@@ -50,7 +32,7 @@ Public Class PlaylistTests
     Public Sub LoadFolderAddsItsSupportedFilesSorted()
         Dim m = Music()
         Using f = ConvertTests.Player()
-            Ui.Answer(AddressOf f.Button7.PerformClick, Chosen(m))
+            Ui.Answer(AddressOf f.Button7.PerformClick, Ui.Chosen(m))
             Assert.Equal({m & "/a é.wav", m & "/c.ogg"}, ConvertTests.Entries(f))
         End Using
     End Sub
@@ -59,7 +41,7 @@ Public Class PlaylistTests
     Public Sub LoadFolderTreeAddsSubFoldersToo()
         Dim m = Music()
         Using f = ConvertTests.Player()
-            Ui.Answer(AddressOf f.Button4.PerformClick, Chosen(m))
+            Ui.Answer(AddressOf f.Button4.PerformClick, Ui.Chosen(m))
             Assert.Equal({m & "/a é.wav", m & "/c.ogg", m & "/sub/d.flac", m & "/sub/e/f.mp3"}, ConvertTests.Entries(f))
         End Using
     End Sub
