@@ -31,11 +31,15 @@ Public Module Ui
         Return Path.GetFullPath(file)
     End Function
 
-    ''' <summary>A stand-in disc: the folder "e:" in the working folder with one WAV a track.</summary>
+    ''' <summary>
+    ''' A stand-in disc laid out as the README says: the folder "e:" in the working folder with one
+    ''' WAV a track, and beside the folder a link "e:\Track01.cda" to each track.
+    ''' </summary>
     Public Sub Disc(tracks As Integer, Optional seconds As Double = 0.5)
         For i = 1 To tracks
             Tone("e:/Track" & i.ToString("00") & ".wav", seconds)
             File.Move("e:/Track" & i.ToString("00") & ".wav", "e:/Track" & i.ToString("00") & ".cda")
+            Run("ln", "-s e:/Track" & i.ToString("00") & ".cda ""e:\Track" & i.ToString("00") & ".cda""")
         Next
     End Sub
 

@@ -45,10 +45,10 @@ done:
             Exit Sub
         End If
 
-        For Each foundFile As String In My.Computer.FileSystem.GetFiles(driveletter.Text + ":")
-            ' Mid from position 4 for 11 characters turns "E:\Track01.cda" into "Track01.cda".
-            ' This only fits names of exactly that length.
-            playlist.Items.Add(Mid(foundFile, 4, 11))
+        ' Sorted by name, the order in which Windows lists them, so track order is kept.
+        For Each foundFile As String In My.Computer.FileSystem.GetFiles(driveletter.Text + ":").OrderBy(Function(x) x, StringComparer.Ordinal)
+            ' The entry is the track's file name: "E:\Track01.cda" gives "Track01.cda".
+            playlist.Items.Add(Path.GetFileName(foundFile))
         Next
 done:
     End Sub

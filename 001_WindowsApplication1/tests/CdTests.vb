@@ -66,8 +66,7 @@ Public Class CdTests
         File.Move(Ui.Tone("e:/2.wav", 0.3), "e:/Track02.cda")
         Dim pur = Path.Combine(Application.StartupPath, "playlist", "cd" & Guid.NewGuid().ToString("N").Substring(0, 6) & ".pur")
         File.WriteAllLines(pur, {"e:\Track01.cda", "e:\Track02.cda"})
-        ' play() compares times written as hour, minute and second joined: keep off a minute's end.
-        If Date.Now.Second >= 50 Then Thread.Sleep((61 - Date.Now.Second) * 1000)
+        AwayFromAMinutesEnd()
         Using f = Ui.Shown(New WindowsApplication1.Form1())
             Ui.Answer(Sub() f.Button6.PerformClick(), Ui.Typed(Path.GetFileName(pur)))
             File.Delete(pur)
@@ -78,13 +77,21 @@ Public Class CdTests
     End Sub
 
     <Fact>
-    Public Sub JustLoadCdTracksListsOneEntryATrack()
+    Public Sub JustLoadCdTracksListsTheTracksWhichPlayInTurn()
         Ui.WorkDir()
-        Ui.Disc(2)
+        Ui.Disc(2, 2)
+        AwayFromAMinutesEnd()
         Using f = Ui.Shown(New WindowsApplication1.Form1())
             f.Button2.PerformClick()
-            Assert.Equal(2, f.playlist.Items.Count)
+            Assert.Equal({"Track01.cda", "Track02.cda"}, f.playlist.Items.Cast(Of String)())
+            f.playlist.SelectedIndex = 0
+            Assert.Equal({"e 1", "e 2"}, Played(f, Sub() f.Button3.PerformClick(), "playcdtrack.bat"))
         End Using
+    End Sub
+
+    ''' <summary>play() compares times written as hour, minute and second joined: keep off a minute's end.</summary>
+    Private Shared Sub AwayFromAMinutesEnd()
+        If Date.Now.Second >= 50 Then Thread.Sleep((61 - Date.Now.Second) * 1000)
     End Sub
 
 End Class

@@ -209,9 +209,10 @@ quitting:
             Exit Sub
         End If
 
-        For Each foundFile As String In My.Computer.FileSystem.GetFiles(driveletter.Text & ":")
-            ' Keeps the first 14 characters, which is exactly the length of "D:\Track01.cda".
-            ddrive = Mid(foundFile, 1, 14)
+        ' Sorted by name, the order in which Windows lists them, so track order is kept.
+        For Each foundFile As String In My.Computer.FileSystem.GetFiles(driveletter.Text & ":").OrderBy(Function(x) x, StringComparer.Ordinal)
+            ' The entry is the drive letter, ":\" and the track's file name, as "D:\Track01.cda".
+            ddrive = driveletter.Text & ":\" & Path.GetFileName(foundFile)
             playlist.Items.Add(ddrive)
         Next
 

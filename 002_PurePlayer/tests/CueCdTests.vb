@@ -66,16 +66,34 @@ Public Class CueCdTests
         End Using
     End Sub
 
+    ''' <summary>The arguments of each playcdtrack.bat started: drive, track and the WASAPI box.</summary>
+    Private Shared Function CdTracks(seen As List(Of String())) As String()
+        Return seen.Where(Function(a) a(2).EndsWith("/playcdtrack.bat")).Select(Function(a) String.Join(" ", a.Skip(3))).ToArray()
+    End Function
+
     <Fact>
-    Public Sub CdEntryRipsItsTrackIntoTempAndPlaysIt()
+    Public Sub LoadCdTracksListsTheTracksWhichPlayInTurn()
         Ui.WorkDir()
         Ui.Disc(2)
-        Using f = Playing.Listed(Ui.Shown(New PurePlayer.Form1()), "e:\Track02.cda")
-            f.driveletter.Text = "e"
+        Using f = Ui.Shown(New PurePlayer.Form1())
+            f.Button2.PerformClick()
+            Assert.Equal({"e:\Track01.cda", "e:\Track02.cda"}, f.playlist.Items.Cast(Of String)())
             f.playlist.SelectedIndex = 0
-            Dim seen = Playing.Started(f, AddressOf f.Button3.PerformClick)
-            Assert.Equal({"e", "2", "0"}, seen.Single(Function(a) a(2).EndsWith("/playcdtrack.bat")).Skip(3))
-            Assert.Equal(New FileInfo("e:/Track02.cda").Length, New FileInfo(Playing.Players(seen).Single()).Length)
+            Assert.Equal({"e 1 0", "e 2 0"}, CdTracks(Playing.Started(f, AddressOf f.Button3.PerformClick, 2)))
+            f.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CdEntriesRipTheirTracksIntoTempAndPlayInListOrder()
+        Ui.WorkDir()
+        Ui.Disc(2)
+        Using f = Playing.Listed(Ui.Shown(New PurePlayer.Form1()), "e:\Track02.cda", "e:\Track01.cda")
+            f.playlist.SelectedIndex = 0
+            Dim seen = Playing.Started(f, AddressOf f.Button3.PerformClick, 2)
+            Assert.Equal({"e 2 0", "e 1 0"}, CdTracks(seen))
+            Assert.Equal({"Track02.wav", "Track01.wav"}, Playing.Players(seen).Select(AddressOf Path.GetFileName))
+            Assert.Equal(New FileInfo("e:/Track02.cda").Length, New FileInfo(Playing.Players(seen)(0)).Length)
             f.Close()
         End Using
     End Sub

@@ -17,4 +17,14 @@ Public Class StartTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub WindowOpensWithTheDiscInEDetected()
+        Ui.WorkDir()
+        Ui.Disc(1)
+        Using f = Ui.Shown(New PurePlayer.Form1())
+            Assert.Equal("e", f.driveletter.Text)
+            Assert.Equal("CD Ready", f.cdinfo.Text)
+        End Using
+    End Sub
+
 End Class
