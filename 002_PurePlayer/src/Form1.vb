@@ -69,12 +69,15 @@ Partial Public Class Form1
         arglist.Sort()
         ' count PurePlayer process in memory
         instance1 = 0
+        ' A process that ends during a scan throws when its name is read (Mono). The scans go on,
+        ' entering the If on that error, so a process counts only when Err is clear.
+        On Error Resume Next
         processes = Process.GetProcesses()
         For Each tmp In processes
             ' Both names are counted, so a copy running under either process name is treated as
             ' another instance.
             If tmp.ProcessName = "PurePlayer" Or tmp.ProcessName = "WindowsApplication1" Then 'must match the project name
-                instance1 = instance1 + 1
+                If Err.Number = 0 Then instance1 = instance1 + 1 Else Err.Clear()
             End If
         Next
         ' if more than 1, find last run instance id
@@ -84,7 +87,7 @@ Partial Public Class Form1
             processes = Process.GetProcesses()
             For Each tmp In processes
                 If tmp.ProcessName = "PurePlayer" Or tmp.ProcessName = "WindowsApplication1" Then
-                    instance1 = instance1 + 1
+                    If Err.Number = 0 Then instance1 = instance1 + 1 Else Err.Clear() : Continue For
                     If instance1 > 1 Then
                         ' Only the first two matching processes are compared, even if more are
                         ' running. The one with the earlier start time is killed; on equal start
@@ -111,6 +114,7 @@ Partial Public Class Form1
                 Next
             End If
         End If
+        On Error GoTo 0
 
         For Each arg In arglist
             playlist.Items.Add(arg)

@@ -6,29 +6,67 @@ Imports Xunit
 
 Public Class PlayTests
 
+    ''' <summary>Runs the start command, "stubs/start 002 ARGS", from the working folder.</summary>
+    Private Shared Function Start(args As String) As Process
+        Dim command = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/start"))
+        Return Process.Start(New ProcessStartInfo(command, "002 " & args) With {.UseShellExecute = False})
+    End Function
+
+    ''' <summary>Adds the players and scripts that start to seen until files files were played (or 30 s).</summary>
+    Private Shared Sub Watch(seen As List(Of String()), files As Integer)
+        Dim clock = Stopwatch.StartNew()
+        While Playing.Players(seen).Distinct().Count() < files And clock.Elapsed.TotalSeconds < 30
+            seen.AddRange(Playing.Running().Where(Function(a) Not seen.Any(Function(s) s(0) = a(0) And s(1) = a(1))))
+            Threading.Thread.Sleep(100)
+        End While
+    End Sub
+
+    Private Shared Sub EndAll(ParamArray programs() As Process)
+        For Each program In programs.Where(Function(x) x IsNot Nothing AndAlso Not x.HasExited)
+            program.Kill()
+        Next
+        For Each p In Playing.Running()
+            Ui.Run("kill", "-KILL " & p(0))
+        Next
+    End Sub
+
     <Fact>
     Public Sub StartPlaysTheGivenAudioFilesInSortedOrder()
         Ui.WorkDir()
         Ui.Tone("b.wav")
         Ui.Tone("a.flac")
         File.WriteAllText("x.txt", "not audio")
-        Dim start = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/start"))
-        Dim program = Process.Start(New ProcessStartInfo(start, "002 b.wav x.txt a.flac") With {.UseShellExecute = False})
+        Dim churn = Playing.Churn()
+        Dim program = Start("b.wav x.txt a.flac")
         Dim seen As New List(Of String())
         Try
-            Dim clock = Stopwatch.StartNew()
-            While Playing.Players(seen).Distinct().Count() < 2 And clock.Elapsed.TotalSeconds < 30
-                seen.AddRange(Playing.Running().Where(Function(a) Not seen.Any(Function(s) s(0) = a(0) And s(1) = a(1))))
-                Threading.Thread.Sleep(100)
-            End While
+            Watch(seen, 2)
+            Assert.False(program.HasExited)
         Finally
-            program.Kill()
-            For Each p In Playing.Running()
-                Ui.Run("kill", p(0))
-            Next
+            EndAll(churn, program)
         End Try
         Assert.Equal({"a.flac", "b.wav"}, Playing.Players(seen).Distinct())
         Assert.Equal({"a.flac", "b.wav"}, seen.Where(Function(a) a(2).EndsWith("/pureplayer.bat")).Select(Function(a) a(3)))
+    End Sub
+
+    <Fact>
+    Public Sub SecondStartWithAFileEndsTheCopyAlreadyPlaying()
+        Ui.WorkDir()
+        Ui.Tone("long.wav", 30)
+        Ui.Tone("b.wav")
+        Dim first = Start("long.wav"), second As Process = Nothing
+        Dim seen As New List(Of String())
+        Try
+            Watch(seen, 1)
+            second = Start("b.wav")
+            Watch(seen, 2)
+            Assert.True(first.WaitForExit(5000))
+            Assert.DoesNotContain("long.wav", Playing.Players(Playing.Running()))
+            Assert.False(second.HasExited)
+        Finally
+            EndAll(first, second)
+        End Try
+        Assert.Equal({"long.wav", "b.wav"}, Playing.Players(seen).Distinct())
     End Sub
 
     <Fact>
@@ -46,7 +84,7 @@ Public Class PlayTests
     <Fact>
     Public Sub PlayingGoesOnWhileOtherProcessesComeAndGo()
         Ui.WorkDir()
-        Dim churn = Process.Start("sh", "-c ""while :; do /bin/true; done""")
+        Dim churn = Playing.Churn()
         Try
             Using f = Playing.Listed(Ui.Shown(New PurePlayer.Form1()), Ui.Tone("a.wav"), Ui.Tone("b.wav"))
                 f.playlist.SelectedIndex = 0

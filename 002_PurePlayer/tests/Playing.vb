@@ -59,6 +59,11 @@ Public Module Playing
         Return started.Where(Function(a) a(1).EndsWith("/.stubs/play")).Select(Function(a) a.Last().Replace("\", "/")).ToList()
     End Function
 
+    ''' <summary>Other processes that start and end all the time, as on a busy desktop; Kill ends them.</summary>
+    Public Function Churn() As Process
+        Return Process.Start("sh", "-c ""while :; do /bin/true; done""")
+    End Function
+
     ''' <summary>Raises a protected On... event method, as a key press or double-click would.</summary>
     Public Sub Raise(c As Control, name As String, e As EventArgs)
         GetType(Control).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
