@@ -37,9 +37,10 @@ Public Module Ui
     ''' </summary>
     Public Sub Disc(tracks As Integer, Optional seconds As Double = 0.5)
         For i = 1 To tracks
-            Tone("e:/Track" & i.ToString("00") & ".wav", seconds)
-            File.Move("e:/Track" & i.ToString("00") & ".wav", "e:/Track" & i.ToString("00") & ".cda")
-            Run("ln", "-s e:/Track" & i.ToString("00") & ".cda ""e:\Track" & i.ToString("00") & ".cda""")
+            Dim track = "Track" & i.ToString("00")
+            Tone("e:/" & track & ".wav", seconds)
+            File.Move("e:/" & track & ".wav", "e:/" & track & ".cda")
+            Run("ln", "-s e:/" & track & ".cda ""e:\" & track & ".cda""")
         Next
     End Sub
 
@@ -63,23 +64,28 @@ Public Module Ui
     ''' </summary>
     Public Function Answer(click As Action, ParamArray answers() As Action(Of Form)) As List(Of String)
         Dim said As New List(Of String)
-        Dim t As New Timer With {.Interval = 300}
-        AddHandler t.Tick, Sub()
-                               Dim d = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Modal)
-                               If d Is Nothing OrElse said.Count > 0 AndAlso d.Tag Is said Then Return
-                               d.Tag = said
-                               Dim text = d.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                               said.Add(If(text Is Nothing, d.Text, CStr(text.GetValue(d))))
-                               If said.Count <= answers.Length Then answers(said.Count - 1)(d) Else Press(d, "OK")
-                           End Sub
+        Ticking(300, Sub()
+                         Dim d = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Modal)
+                         If d Is Nothing OrElse said.Count > 0 AndAlso d.Tag Is said Then Return
+                         d.Tag = said
+                         Dim text = d.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                         said.Add(If(text Is Nothing, d.Text, CStr(text.GetValue(d))))
+                         If said.Count <= answers.Length Then answers(said.Count - 1)(d) Else Press(d, "OK")
+                     End Sub, click)
+        Return said
+    End Function
+
+    ''' <summary>Runs a click while a timer calls tick every interval ms.</summary>
+    Public Sub Ticking(interval As Integer, tick As Action, click As Action)
+        Dim t As New Timer With {.Interval = interval}
+        AddHandler t.Tick, Sub() tick()
         t.Start()
         Try
             click()
         Finally
             t.Stop()
         End Try
-        Return said
-    End Function
+    End Sub
 
     ''' <summary>Clicks the dialog's button that has this text.</summary>
     Public Sub Press(d As Form, text As String)

@@ -16,7 +16,7 @@ Public Class PlayTests
     Private Shared Sub Watch(seen As List(Of String()), files As Integer)
         Dim clock = Stopwatch.StartNew()
         While Playing.Players(seen).Distinct().Count() < files And clock.Elapsed.TotalSeconds < 30
-            seen.AddRange(Playing.Running().Where(Function(a) Not seen.Any(Function(s) s(0) = a(0) And s(1) = a(1))))
+            Playing.Look(seen)
             Threading.Thread.Sleep(100)
         End While
     End Sub

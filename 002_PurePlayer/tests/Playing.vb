@@ -35,24 +35,22 @@ Public Module Playing
         Dim seen As New List(Of String())
         Dim stopped = False
         Dim clock = Stopwatch.StartNew()
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               For Each argv In Running()
-                                   If Not seen.Any(Function(s) s(0) = argv(0) And s(1) = argv(1)) Then seen.Add(argv)
-                               Next
-                               If Not stopped And (stopAfter > 0 And Players(seen).Count >= stopAfter Or clock.Elapsed.TotalSeconds > 40) Then
-                                   stopped = True
-                                   If [stop] Is Nothing Then f.Button15.PerformClick() Else [stop]()
-                               End If
-                           End Sub
-        t.Start()
-        Try
-            click()
-        Finally
-            t.Stop()
-        End Try
+        Ui.Ticking(100, Sub()
+                            Look(seen)
+                            If Not stopped And (stopAfter > 0 And Players(seen).Count >= stopAfter Or clock.Elapsed.TotalSeconds > 40) Then
+                                stopped = True
+                                If [stop] Is Nothing Then f.Button15.PerformClick() Else [stop]()
+                            End If
+                        End Sub, click)
         Return seen
     End Function
+
+    ''' <summary>Adds to seen each player or script now running that it does not hold yet.</summary>
+    Public Sub Look(seen As List(Of String()))
+        For Each argv In Running()
+            If Not seen.Any(Function(s) s(0) = argv(0) And s(1) = argv(1)) Then seen.Add(argv)
+        Next
+    End Sub
 
     ''' <summary>The files that the players among them played.</summary>
     Public Function Players(started As List(Of String())) As List(Of String)
