@@ -24,13 +24,13 @@ Public Class Form1
         Dim appdir As String
         Dim par As String
         appdir = Application.StartupPath
-        par = appdir & "\playcdall.bat " & driveletter.Text
+        par = """" & appdir & "\playcdall.bat"" " & driveletter.Text
         ' Shell with Wait=True blocks until the script exits, so the form is hidden for as long as
         ' the script runs.
         Me.Visible() = False
         Dim Handle As Long = Shell(par, AppWinStyle.NormalFocus, True)
-        Me.Visible() = True
 done:
+        Me.Visible() = True
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
@@ -127,7 +127,9 @@ done:
     End Sub
 
     ''' <summary>
-    ''' This kills any running helper script by image name, whichever mode started it.
+    ''' This kills any running helper script by image name, whichever mode started it, and the
+    ''' player, ripper and decoder that the scripts run: a batch script runs under the command
+    ''' interpreter, not under its own name, and ends when its player ends.
     ''' </summary>
     Private Sub Stopplay()
         Dim par As String
@@ -140,6 +142,13 @@ done:
         Handle = Shell(par, AppWinStyle.MinimizedNoFocus, True)
 
         par = "TASKKILL /F /IM " & """playcdtrack.bat " & """"
+        Handle = Shell(par, AppWinStyle.MinimizedNoFocus, True)
+
+        par = "TASKKILL /F /IM " & """play.exe " & """"
+        Handle = Shell(par, AppWinStyle.MinimizedNoFocus, True)
+        par = "TASKKILL /F /IM " & """freaccmd.exe " & """"
+        Handle = Shell(par, AppWinStyle.MinimizedNoFocus, True)
+        par = "TASKKILL /F /IM " & """MAC.exe " & """"
         Handle = Shell(par, AppWinStyle.MinimizedNoFocus, True)
     End Sub
 
@@ -161,7 +170,7 @@ done:
         Dim appdir As String
         Dim par As String
         appdir = Application.StartupPath
-        par = appdir & "\ripallcd.bat " & driveletter.Text
+        par = """" & appdir & "\ripallcd.bat"" " & driveletter.Text
         Me.Visible() = False
 
         ' This blocks until every track has been ripped.
@@ -197,7 +206,7 @@ done:
             playlist.ClearSelected()
             playlist.SelectedIndex = ripped
             selitem = playlist.SelectedItem
-            par = appdir & "\pureplayer.bat " & """" & selitem & """"
+            par = """" & appdir & "\pureplayer.bat"" """ & selitem & """"
             Handle = Shell(par, AppWinStyle.NormalFocus, True)
 
             ' The loop goes on only while a file named "chk" exists in the program folder after
@@ -210,8 +219,8 @@ done:
 
             ripped = ripped + 1
         Loop
-        Me.Visible() = True
 done:
+        Me.Visible() = True
     End Sub
 
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
@@ -231,7 +240,7 @@ done:
         Dim par As String
         appdir = Application.StartupPath
         ' Only the first track is ripped while blocking, so playback can start quickly.
-        par = appdir & "\ripfirsttrack.bat " & driveletter.Text
+        par = """" & appdir & "\ripfirsttrack.bat"" " & driveletter.Text
         Me.Visible() = False
         Dim Handle As Integer = Shell(par, AppWinStyle.NormalFocus, True)
 
@@ -240,7 +249,7 @@ done:
             Exit Sub
         End If
 
-        par = appdir & "\ripresttracks.bat " & driveletter.Text
+        par = """" & appdir & "\ripresttracks.bat"" " & driveletter.Text
         ' Wait=False lets the remaining tracks rip in the background while this loop plays.
         Handle = Shell(par, AppWinStyle.NormalNoFocus, False)
 
@@ -267,7 +276,7 @@ done:
             playlist.ClearSelected()
             playlist.SelectedIndex = ripped
             selitem = playlist.SelectedItem
-            par = appdir & "\pureplayer.bat " & """" & selitem & """"
+            par = """" & appdir & "\pureplayer.bat"" """ & selitem & """"
             Handle = Shell(par, AppWinStyle.NormalFocus, True)
             If Dir(appdir & "\chk") <> "" Then
                 todo = 0
@@ -286,9 +295,9 @@ done:
             Next
             playlist.Refresh()
         Loop
-        Me.Visible() = True
 
 done:
+        Me.Visible() = True
     End Sub
 
 
@@ -350,7 +359,7 @@ done:
             playitem Like "*.mp3" Or playitem Like "*.Mp3" Or playitem Like "*.mP3" Or playitem Like "*.MP3" Or playitem Like "*.mP3" Or playitem Like "*.Mp3" Or _
             playitem Like "*.ape" Or playitem Like "*.Ape" Or playitem Like "*.aPe" Or playitem Like "*.apE" Or playitem Like "*.APe" Or playitem Like "*.aPE" Or playitem Like "*.ApE" Or playitem Like "*.APE" Or _
             playitem Like "*.ogg" Or playitem Like "*.Ogg" Or playitem Like "*.oGg" Or playitem Like "*.ogG" Or playitem Like "*.OGg" Or playitem Like "*.oGG" Or playitem Like "*.OgG" Or playitem Like "*.OGG" Or _
-            playitem Like "*.flac" Or playitem Like "*.Flac" Or playitem Like "*.fLac" Or playitem Like "*.flAc" Or playitem Like "*.flaC" Or playitem Like "*.FLac" Or playitem Like "*.FlAc" Or playitem Like "*.FlaC" Or playitem Like "*.fLAc" Or playitem Like "*.fLaC" Or playitem Like "*.flAC" Or playitem Like "*.FLAc" Or playitem Like "*.FlAC" Or playitem Like "*.fLAC" Or playitem Like "*.FLAC" Then
+            playitem Like "*.flac" Or playitem Like "*.Flac" Or playitem Like "*.fLac" Or playitem Like "*.flAc" Or playitem Like "*.flaC" Or playitem Like "*.FLac" Or playitem Like "*.FlAc" Or playitem Like "*.FlaC" Or playitem Like "*.fLAc" Or playitem Like "*.fLaC" Or playitem Like "*.flAC" Or playitem Like "*.FLAc" Or playitem Like "*.FlAC" Or playitem Like "*.fLAC" Or playitem Like "*.FLaC" Or playitem Like "*.FLAC" Then
                 ' The index advances only when an item is kept. A removal shifts the next item
                 ' into the current index, so that index is examined again.
                 check = check + 1
@@ -435,8 +444,8 @@ done:
 
     Private Sub Button13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button13.Click
         Dim length, i As Integer
-        ' This holds at most 1001 selected indices (0 to 1000).
-        Dim selecteditems(1000), selindex2 As Integer
+        ' This holds one slot for each selected index.
+        Dim selecteditems(playlist.SelectedIndices.Count), selindex2 As Integer
         Dim selitem
 
 
@@ -480,7 +489,7 @@ done:
 
     Private Sub Button14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button14.Click
         Dim length, i As Integer
-        Dim selecteditems(1000), selindex2 As Integer
+        Dim selecteditems(playlist.SelectedIndices.Count), selindex2 As Integer
         Dim selitem
         For Each selindex2 In playlist.SelectedIndices
             selecteditems(length) = selindex2
@@ -588,7 +597,7 @@ done:
                 End If
                 ' CInt("01") = 1 is passed to the script as the track number.
                 int_chk2 = CInt(item)
-                par = appdir & "\playcdtrack.bat " & driveletter.Text & " " & int_chk2
+                par = """" & appdir & "\playcdtrack.bat"" " & driveletter.Text & " " & int_chk2
                 Handle = Shell(par, AppWinStyle.NormalFocus, True)
 
                 If Dir(appdir & "\chk") <> "" Then
@@ -629,7 +638,7 @@ done:
                 playlist.SelectedIndex = SelectedIndex
                 item = playlist.SelectedItem
 
-                par = appdir & "\pureplayer.bat " & """" & item & """"
+                par = """" & appdir & "\pureplayer.bat"" """ & item & """"
                 ' A missing file ends playback instead of skipping to the next entry.
                 If Not File.Exists(item) Then
                     Me.Visible() = True
