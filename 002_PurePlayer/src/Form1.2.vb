@@ -64,12 +64,13 @@ Or myProcess.ProcessName = "mppdec *32" Or myProcess.ProcessName = "mppdec.exe" 
         Next
         output.Text = "Stopping"
         ' The file is removed only if it exists, bdtrack is not "123", and the path contains
-        ' "pureplayer" followed later by "bd", so only the player's own disc track files qualify.
+        ' "pureplayer" (in any case) followed later by "bd", so only the player's own disc track
+        ' files qualify.
         If bdtrack <> "123" And System.IO.File.Exists(bdtrack) _
-            And bdtrack Like "*pureplayer*bd*" And Not bdtrack Like "*[&|<>^%""]*" Then
+            And LCase(bdtrack) Like "*pureplayer*bd*" And Not bdtrack Like "*[&|<>^%""]*" Then
             ' Wait is True, so this call blocks until the script exits and "Stopped" appears only
             ' after the deletion has finished.
-            Shell(path & "\delmy.bat " & bdtrack, vbHide, True)
+            Shell("""" & path & "\delmy.bat"" """ & bdtrack & """", vbHide, True)
         End If
         Threading.Thread.Sleep(100)
         output.Text = "Stopped"

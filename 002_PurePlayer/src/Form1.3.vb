@@ -5,7 +5,7 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     Dim wasapi As Integer
-    Public Declare Sub mouse_event Lib "user32" (ByVal dwFlags As Long, ByVal dx As Long, ByVal dy As Long, ByVal cButtons As Long, ByVal dwExtraInfo As Long)
+    Public Declare Sub mouse_event Lib "user32" (ByVal dwFlags As Integer, ByVal dx As Integer, ByVal dy As Integer, ByVal cButtons As Integer, ByVal dwExtraInfo As Integer)
 
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
         Dim newpath As String
@@ -18,8 +18,8 @@ Partial Public Class Form1
         Dim b1 As Boolean
 
 
-            ' Any runtime error jumps to label 60, which re-enables the repeat-one and shuffle
-            ' boxes before leaving.
+            ' Any runtime error jumps to label 60, which shows the error and re-enables the
+            ' repeat-one and shuffle boxes before leaving.
             On Error GoTo 60
 
             If driveletter.Text = "" Then
@@ -42,7 +42,7 @@ Partial Public Class Form1
 
             newpath = Application.StartupPath
 
-            command = newpath & "\ripfirsttrack.bat " & driveletter.Text
+            command = """" & newpath & "\ripfirsttrack.bat"" " & driveletter.Text
             output.Text = "Ripping..."
             output.Refresh()
 
@@ -62,7 +62,7 @@ Partial Public Class Form1
                 Exit Sub
             End If
 
-            command = newpath & "\ripresttracks.bat " & driveletter.Text
+            command = """" & newpath & "\ripresttracks.bat"" " & driveletter.Text
 
             If showcmd.Checked = False Then
                 ' This does not wait, so the remaining tracks rip in the background while playback
@@ -74,10 +74,11 @@ Partial Public Class Form1
 
             filesize = 0
             ' This polls once a second, adding up the temp folder's file sizes in KB until the
-            ' total reaches 40000.
-            While filesize < 40000
+            ' total reaches 40000 or the ripping has ended.
+            While filesize < 40000 And checkrunning()
                 dirinfo = New DirectoryInfo(newpath & "\temp\")
                 files = dirinfo.GetFiles()
+                filesize = 0
                 For Each file In files
                     filesize = filesize + (file.Length / 1024)
                 Next file
@@ -137,9 +138,9 @@ Partial Public Class Form1
                     wasapi = 0
                 End If
 
-                ' The path is quoted so spaces survive, and the last argument is 1 for WASAPI or 0
+                ' The paths are quoted so spaces survive, and the last argument is 1 for WASAPI or 0
                 ' otherwise.
-                command = newpath & "\pureplayer.bat " & Chr(34) & s1 & Chr(34) & " " & wasapi
+                command = Chr(34) & newpath & "\pureplayer.bat" & Chr(34) & " " & Chr(34) & s1 & Chr(34) & " " & wasapi
                 Application.DoEvents()
 
                 output.Focus()
@@ -170,7 +171,9 @@ Partial Public Class Form1
                     Exit Sub
                 End If
 
-                If playlist.Items.Count > count Then
+                ' When the file just played is gone from temp, the rebuilt list below is one
+                ' entry shorter and the next file takes its index.
+                If playlist.Items.Count > count And IO.File.Exists(s1) Then
                     count = count + 1
                 End If
 
@@ -193,6 +196,7 @@ Partial Public Class Form1
             Loop
 
 60:
+            MsgBox(Err.Description)
             repeatone.Enabled = True
             shuffle.Enabled = True
 

@@ -122,6 +122,7 @@ Partial Public Class Form1
             Or value Like "*.flAC" _
             Or value Like "*.FLAc" _
             Or value Like "*.FlAC" _
+            Or value Like "*.FLaC" _
             Or value Like "*.fLAC" _
             Or value Like "*.FLAC" _
             Or value Like "*.wma" _
@@ -257,7 +258,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub goup()
         Dim i As Integer
-        Dim indices(1000) As Integer
+        Dim indices(playlist.SelectedIndices.Count) As Integer
         Dim counter As Integer = 0
         For Each i In playlist.SelectedIndices
             indices(counter) = i
@@ -284,7 +285,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub godown()
         Dim i As Integer
-        Dim indices(1000) As Integer
+        Dim indices(playlist.SelectedIndices.Count) As Integer
         Dim counter As Integer = 0
         For Each i In playlist.SelectedIndices
             indices(counter) = i

@@ -90,6 +90,14 @@ Partial Public Class Form1
             Me.Text = shortname
             playlist.Refresh()
 
+            ' The entry that plays next is selected and its extension read, so that a cue sheet
+            ' reached after another entry is split too.
+            If sellist < playlist.Items.Count Then
+                playlist.ClearSelected()
+                playlist.SelectedIndex = sellist
+                ext = My.Computer.FileSystem.GetFileInfo(playlist.SelectedItem).Extension
+            End If
+
             If ext = ".cue" Or ext = ".Cue" Or ext = ".cUe" Or ext = ".cuE" Or ext = ".CUe" Or ext = ".CuE" Or ext = ".cUE" Or ext = ".CUE" Then
 
                 ' Repeat-all is switched off while cuesplit runs and put back to its earlier state
@@ -100,18 +108,20 @@ Partial Public Class Form1
                 cuesplit()
 
                 If b = False Then
+                    repeatall.Checked = didrepeat
                     Stopplay()
                     Exit Sub
                 End If
 
                 playlist.ClearSelected()
                 ' When the tempcue folder exists the selection stays on the cue entry, otherwise
-                ' it moves to the entry after it.
+                ' it moves to the entry after it, and playing goes on from there.
                 tempdir = New DirectoryInfo(folder & "\tempcue")
                 If tempdir.Exists Then
                     playlist.SelectedIndex = pl
                 Else
                     playlist.SelectedIndex = pl + 1
+                    sellist = pl + 1
                 End If
                 playlist.Refresh()
                 repeatall.Checked = didrepeat
@@ -151,7 +161,11 @@ Partial Public Class Form1
             fullname = playlist.SelectedItem
             If Not File.Exists(fullname) Then
                 If playlist.SelectedIndex < playlist.Items.Count - 1 Then
-                    playlist.SelectedIndex = playlist.SelectedIndex + 1
+                    ' The entry after a missing one plays in its place.
+                    sellist = playlist.SelectedIndex + 1
+                    playlist.ClearSelected()
+                    playlist.SelectedIndex = sellist
+                    fullname = playlist.SelectedItem
                 Else
                     playlist.SelectedIndex = 0
 
@@ -164,8 +178,8 @@ Partial Public Class Form1
 
             If ext = ".cda" Then
 
-                ' From here on, any runtime error jumps to out, which clears the status text and
-                ' leaves play.
+                ' From here on, any runtime error jumps to out, which shows the error in the status
+                ' text and leaves play.
                 On Error GoTo out
 
                 If driveletter.Text = "" Then
@@ -197,7 +211,7 @@ Partial Public Class Form1
                 End If
                 ' The script gets the drive letter, the track number and 1 or 0 for the WASAPI
                 ' box.
-                hwm = folder & "\playcdtrack.bat " & driveletter.Text & " " & track & " " & wasapi
+                hwm = Chr(34) & folder & "\playcdtrack.bat" & Chr(34) & " " & driveletter.Text & " " & track & " " & wasapi
             Else
 
                 bdtrack = "123"
@@ -226,9 +240,9 @@ Partial Public Class Form1
                     wasapi = 0
                 End If
 
-                ' The path is wrapped in quote marks so a path with spaces stays one script
+                ' The paths are wrapped in quote marks so a path with spaces stays one script
                 ' argument.
-                hwm = folder & "\pureplayer.bat " & Chr(34) & fullname & Chr(34) & " " & wasapi
+                hwm = Chr(34) & folder & "\pureplayer.bat" & Chr(34) & " " & Chr(34) & fullname & Chr(34) & " " & wasapi
 
                 If Dir(fullname) = "" Then
                     output.Text = "No dir found"
@@ -317,14 +331,15 @@ out3:
             endsum = checkEstring
 
             ' Interval starts at 5000, goes up by one on a pass under 3 stamp units and down by
-            ' one otherwise; playback stops once it reaches 100, after a net 4900 slower passes.
+            ' one otherwise; playback stops once it reaches 5030, after a net 30 quick passes
+            ' (entries that fail at once, as CD entries without a drive letter).
             If endsum - checksum < 3 Then
                 interval = interval + 1
             Else
                 interval = interval - 1
             End If
 
-            If interval = 100 Then
+            If interval = 5030 Then
                 Stopplay()
                 Exit Sub
             End If
@@ -332,7 +347,7 @@ out3:
         End While
 
 out:
-        output.Text = ""
+        output.Text = Err.Description
 
 
         Me.Visible = True
@@ -391,17 +406,17 @@ out:
         If IO.File.Exists(cmdline) Then IO.File.Delete(cmdline)
 
         'Delete backup if it exists
-        cmdline = folder & "\delbd.bat"
+        cmdline = Chr(34) & folder & "\delbd.bat" & Chr(34)
         ' Each cleanup script runs with Wait set, so one finishes before the next starts and
         ' before the form closes.
         Shell(cmdline, AppWinStyle.Hide, True)
 
         'Delete Temp wav files if they exist
-        cmdline = folder & "\deltempwav.bat"
+        cmdline = Chr(34) & folder & "\deltempwav.bat" & Chr(34)
         Shell(cmdline, AppWinStyle.Hide, True)
 
         'Delete Temp cue files if they exist
-        cmdline = folder & "\deltempcue.bat"
+        cmdline = Chr(34) & folder & "\deltempcue.bat" & Chr(34)
         Shell(cmdline, AppWinStyle.Hide, True)
 
     End Sub
@@ -589,7 +604,7 @@ out:
             Exit Sub
         End If
 
-        home = folder & "\maketempwav.bat"
+        home = Chr(34) & folder & "\maketempwav.bat" & Chr(34)
         Shell(home, AppWinStyle.Hide, True)
 
         For Each Str In playlist.SelectedIndices
@@ -648,7 +663,7 @@ out:
             ' WAV input is copied as it is, and dummy.bat is returned so the caller still gets a
             ' command to run.
             System.IO.File.Copy(allpath, folder & "\tempwav\" & newname, True)
-            doit = folder & "\dummy.bat"
+            doit = Chr(34) & folder & "\dummy.bat" & Chr(34)
 
         ElseIf ext = ".cda" Or ext = ".Cda" Or ext = ".cDa" Or ext = ".cdA" Or ext = ".CDa" Or ext = ".cDA" Or ext = ".CdA" Or ext = ".CDA" Then
             Dim finda As Integer
@@ -661,15 +676,15 @@ out:
                 finda = Mid(allpath, 9, 2)
 
             End If
-            doit = folder & "\freaccmd -e WAVE -o " & Chr(34) & folder & "\tempwav\" & newname & Chr(34) & " -cd " & driveletter.Text & " -track " & finda
+            doit = Chr(34) & folder & "\freaccmd" & Chr(34) & " -e WAVE -o " & Chr(34) & folder & "\tempwav\" & newname & Chr(34) & " -cd " & driveletter.Text & " -track " & finda
         ElseIf ext = ".ape" Or ext = ".Ape" Or ext = ".aPe" Or ext = ".apE" Or ext = ".APe" Or ext = ".aPE" Or ext = ".ApE" Or ext = ".APE" Then
-            doit = folder & "\MAC.exe " & Chr(34) & allpath & Chr(34) & " " & Chr(34) & folder & "\tempwav\" & newname & Chr(34) & " -d"
+            doit = Chr(34) & folder & "\MAC.exe" & Chr(34) & " " & Chr(34) & allpath & Chr(34) & " " & Chr(34) & folder & "\tempwav\" & newname & Chr(34) & " -d"
         ElseIf ext = ".mpc" Or ext = ".Mpc" Or ext = ".mPc" Or ext = ".mpC" Or ext = ".MPc" Or ext = ".mPC" Or ext = ".MpC" Or ext = ".MPC" Then
-            doit = folder & "\mppdec.exe --silent " & Chr(34) & allpath & Chr(34) & " " & Chr(34) & folder & "\tempwav\" & newname & Chr(34)
+            doit = Chr(34) & folder & "\mppdec.exe" & Chr(34) & " --silent " & Chr(34) & allpath & Chr(34) & " " & Chr(34) & folder & "\tempwav\" & newname & Chr(34)
         ElseIf ext = ".wma" Or ext = ".Wma" Or ext = ".wMa" Or ext = ".wmA" Or ext = ".WMa" Or ext = ".wMA" Or ext = ".WmA" Or ext = ".WMA" Or ext = ".aac" Or ext = ".Aac" Or ext = ".aAc" Or ext = ".aaC" Or ext = ".AAc" Or ext = ".aAC" Or ext = ".AaC" Or ext = ".AAC" Or ext = ".m4a" Or ext = ".M4a" Or ext = ".m4A" Or ext = ".M4A" Then
-            doit = folder & "\ffmpeg.exe -i " & Chr(34) & allpath & Chr(34) & " -y " & Chr(34) & folder & "\tempwav\" & newname & Chr(34)
+            doit = Chr(34) & folder & "\ffmpeg.exe" & Chr(34) & " -i " & Chr(34) & allpath & Chr(34) & " -y " & Chr(34) & folder & "\tempwav\" & newname & Chr(34)
         Else
-            doit = folder & "\sox " & Chr(34) & allpath & Chr(34) & " " & Chr(34) & folder & "\tempwav\" & newname & Chr(34)
+            doit = Chr(34) & folder & "\sox" & Chr(34) & " " & Chr(34) & allpath & Chr(34) & " " & Chr(34) & folder & "\tempwav\" & newname & Chr(34)
 
         End If
 
@@ -683,6 +698,7 @@ out:
         Dim dump2 As System.IO.DirectoryInfo
         Dim folder As String
 
+        Dim repeat As Boolean = repeatall.Checked
         repeatall.Checked = False
         b = True
         folder = Application.StartupPath
@@ -694,12 +710,12 @@ out:
         dump2 = New DirectoryInfo(folder & "\tempwav")
         ' Explorer opens the output folder only when it exists and b is still True after to_wav.
         If dump2.Exists And b = True Then
-            dump = "explorer " & folder & "\tempwav"
+            dump = "explorer " & Chr(34) & folder & "\tempwav" & Chr(34)
             Shell(dump, vbNormalFocus, False)
         End If
 
-        ' Repeat-all ends up checked whatever it was before the conversion.
-        repeatall.Checked = True
+        ' Repeat-all is put back as it was before the conversion.
+        repeatall.Checked = repeat
 
     End Sub
 

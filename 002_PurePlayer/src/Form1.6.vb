@@ -52,9 +52,9 @@ Partial Public Class Form1
 
         D3 = New System.IO.DirectoryInfo(execpath & "\tempwav")
         If D3.Exists = False Then
-            d2 = execpath & "\maketempwav.bat"
+            d2 = Chr(34) & execpath & "\maketempwav.bat" & Chr(34)
         Else
-            d2 = execpath & "\inittempwav.bat"
+            d2 = Chr(34) & execpath & "\inittempwav.bat" & Chr(34)
         End If
         ' Waiting for the batch keeps any tool from writing into tempwav before the batch has
         ' ended.
@@ -193,7 +193,7 @@ quitting:
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
 
-        ' Any error ends the handler without a message.
+        ' Any error ends the handler with its message.
         On Error GoTo quitting1
 
         Dim ddrive As String
@@ -217,6 +217,7 @@ quitting:
         Next
 
 quitting1:
+        If Err.Number <> 0 Then MsgBox(Err.Description)
 
     End Sub
 
@@ -236,8 +237,8 @@ quitting1:
         Dim execpath As String
 
         cont = "0"
-        ' Repeat is turned off for the run, and it is always turned on at the end whatever it was
-        ' before.
+        ' Repeat is turned off for the run, and put back as it was at the end.
+        Dim repeat As Boolean = repeatall.Checked
         repeatall.Checked = False
 
         b = True
@@ -250,6 +251,7 @@ quitting1:
 
         If sctr = 0 Then
             MsgBox("Please select at least 1 track")
+            repeatall.Checked = repeat
             Exit Sub
         End If
 
@@ -264,6 +266,7 @@ quitting1:
             If F = ".cue" Or F = ".Cue" Or F = ".cUe" Or F = ".cuE" Or F = ".CUe" _
            Or F = ".CuE" Or F = ".cUE" Or F = ".CUE" Then
                 MsgBox("Cue files not allowed")
+                repeatall.Checked = repeat
                 Exit Sub
             End If
         Next
@@ -272,9 +275,9 @@ quitting1:
 
         D1 = New System.IO.DirectoryInfo(execpath & "\tempwav")
         If D1.Exists = False Then
-            d = execpath & "\maketempwav.bat"
+            d = Chr(34) & execpath & "\maketempwav.bat" & Chr(34)
         Else
-            d = execpath & "\inittempwav.bat"
+            d = Chr(34) & execpath & "\inittempwav.bat" & Chr(34)
         End If
         Shell(d, AppWinStyle.Hide, True)
         Application.DoEvents()
@@ -381,7 +384,7 @@ quitting1:
                     Thread.Sleep(200)
                 End While
 
-                d2 = execpath & "\delmy.bat" & " " & """" & execpath & "\tempwav\" & Replace(d3, F, ".wav") & """"
+                d2 = """" & execpath & "\delmy.bat""" & " " & """" & execpath & "\tempwav\" & Replace(d3, F, ".wav") & """"
 
                 If showcmd.Checked = False Then
                     Shell(d2, AppWinStyle.Hide, True)
@@ -424,11 +427,11 @@ quitting:
         tempDir = New System.IO.DirectoryInfo(execpath & "\tempwav")
         ' Explorer opens only if the run was not stopped.
         If tempDir.Exists = True And b = True Then
-            Shell("explorer" & " " & execpath & "\tempwav", AppWinStyle.NormalFocus, False)
+            Shell("explorer" & " " & Chr(34) & execpath & "\tempwav" & Chr(34), AppWinStyle.NormalFocus, False)
         End If
         Call Stopplay()
 
-        repeatall.Checked = True
+        repeatall.Checked = repeat
 
     End Sub
 
@@ -467,7 +470,7 @@ quitting:
             ' FLAC input is copied directly. dummy.bat is returned so the caller still has a
             ' command to run and wait for.
             System.IO.File.Copy(c, execpath & "\tempwav\" & d1, True)
-            a = execpath & "\dummy.bat"
+            a = Chr(34) & execpath & "\dummy.bat" & Chr(34)
 
         ElseIf d0 = ".cda" Or d0 = ".Cda" Or d0 = ".cDa" Or d0 = ".cdA" Or _
                d0 = ".CDa" Or d0 = ".cDA" Or d0 = ".CdA" Or d0 = ".CDA" Then
@@ -485,14 +488,14 @@ quitting:
             d1 = Replace(c1, d0, ".wav")
 
             ' This writes WAVE, not FLAC, which is why toflac runs a second pass on the .wav.
-            a = execpath & "\freaccmd" & " " & "-e WAVE -o " & Chr(34) & execpath & "\tempwav\" & d1 & Chr(34) _
+            a = Chr(34) & execpath & "\freaccmd" & Chr(34) & " " & "-e WAVE -o " & Chr(34) & execpath & "\tempwav\" & d1 & Chr(34) _
                 & " " & "-cd " & driveletter.Text & " " & "-track " & track
         ElseIf d0 = ".ape" Or d0 = ".Ape" Or d0 = ".aPe" Or d0 = ".apE" Or _
                d0 = ".APe" Or d0 = ".aPE" Or d0 = ".ApE" Or d0 = ".APE" Then
 
             d1 = Replace(c1, d0, ".flac")
 
-            a = execpath & "\ffmpeg.exe" & " " & "-i " & Chr(34) & c & Chr(34) & _
+            a = Chr(34) & execpath & "\ffmpeg.exe" & Chr(34) & " " & "-i " & Chr(34) & c & Chr(34) & _
             " " & "-y" & " " & Chr(34) & execpath & "\tempwav\" & d1 & Chr(34)
 
         ElseIf d0 = ".mpc" Or d0 = ".Mpc" Or d0 = ".mPc" Or d0 = ".mpC" Or _
@@ -500,7 +503,7 @@ quitting:
 
             d1 = Replace(c1, d0, ".flac")
 
-            a = execpath & "\mppdec.exe" & " " & "--silent" & " " & Chr(34) & c & Chr(34) & " " _
+            a = Chr(34) & execpath & "\mppdec.exe" & Chr(34) & " " & "--silent" & " " & Chr(34) & c & Chr(34) & " " _
                 & Chr(34) & execpath & "\tempwav\" & d1 & Chr(34)
 
         ElseIf d0 = ".wma" Or d0 = ".Wma" Or d0 = ".wMa" Or d0 = ".wmA" Or _
@@ -511,12 +514,12 @@ quitting:
 
             d1 = Replace(c1, d0, ".flac")
 
-            a = execpath & "\ffmpeg.exe" & " " & "-i " & Chr(34) & c _
+            a = Chr(34) & execpath & "\ffmpeg.exe" & Chr(34) & " " & "-i " & Chr(34) & c _
                 & Chr(34) & " " & "-y" & " " & Chr(34) & execpath & "\tempwav\" & d1 & Chr(34)
         Else
             ' Every other extension, including .wav, goes to sox.
             d1 = Replace(c1, d0, ".flac")
-            a = execpath & "\" & "sox" & " " & Chr(34) & c & Chr(34) _
+            a = Chr(34) & execpath & "\" & "sox" & Chr(34) & " " & Chr(34) & c & Chr(34) _
                 & " " & Chr(34) & execpath & "\tempwav\" & d1 & Chr(34)
         End If
 

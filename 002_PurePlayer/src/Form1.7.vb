@@ -17,6 +17,7 @@ Partial Public Class Form1
         Dim newfilename As String
         Dim initwav As String
 
+        Dim repeat As Boolean = repeatall.Checked
         repeatall.Checked = False
         b = True
 
@@ -25,6 +26,7 @@ Partial Public Class Form1
         selecttrack = playlist.SelectedItems.Count
         If selecttrack = 0 Then
             MsgBox("Please select at least 1 track")
+            repeatall.Checked = repeat
             Exit Sub
         End If
 
@@ -35,6 +37,7 @@ Partial Public Class Form1
             newfilename = fin.Name
             If fext = ".cue" Or fext = ".Cue" Or fext = ".cUe" Or fext = ".cuE" Or fext = ".CUe" Or fext = ".CuE" Or fext = ".cUE" Or fext = ".CUE" Then
                 MsgBox("Cue files not allowed")
+                repeatall.Checked = repeat
                 Exit Sub
             End If
 
@@ -45,9 +48,9 @@ Partial Public Class Form1
         tempdirinfo = New System.IO.DirectoryInfo(initwav & "\tempwav")
 
         If Not tempdirinfo.Exists Then
-            initpath = initwav & "\maketempwav.bat"
+            initpath = Chr(34) & initwav & "\maketempwav.bat" & Chr(34)
         Else
-            initpath = initwav & "\inittempwav.bat"
+            initpath = Chr(34) & initwav & "\inittempwav.bat" & Chr(34)
         End If
         Shell(initpath, AppWinStyle.Hide, True)
         Application.DoEvents()
@@ -135,7 +138,7 @@ Partial Public Class Form1
                     Application.DoEvents()
                     Thread.Sleep(200)
                 End While
-                initpath = initwav & "\delmy.bat """ & initwav & "\tempwav\" & Replace(newfilename, fext, ".wav") & """"
+                initpath = """" & initwav & "\delmy.bat"" """ & initwav & "\tempwav\" & Replace(newfilename, fext, ".wav") & """"
                 If Not showcmd.Checked Then
                     Shell(initpath, AppWinStyle.Hide, True)
                 Else
@@ -162,9 +165,9 @@ Partial Public Class Form1
         output.Text = "Done"
         tempDir = New System.IO.DirectoryInfo(initwav & "\tempwav")
         If tempDir.Exists And b Then
-            Shell("explorer " & initwav & "\tempwav", AppWinStyle.NormalFocus)
+            Shell("explorer """ & initwav & "\tempwav""", AppWinStyle.NormalFocus)
         End If
-        repeatall.Checked = True
+        repeatall.Checked = repeat
         Stopplay()
     End Sub
 
@@ -195,23 +198,23 @@ Partial Public Class Form1
 
             wavfilename = Replace(newfilename, fext, ".mp3")
             File.Copy(infile, tempdirinfo & "\tempwav\" & wavfilename, True)
-            recodecmd = tempdirinfo & "\dummy.bat"
+            recodecmd = """" & tempdirinfo & "\dummy.bat"""
 
             Return recodecmd
 
         Else
 
-            If fext = ".cda" Or fext = ".Cda" Or fext = ".cDa" Or fext = ".cdA" Or fext = ".CDa" Or fext = ".cDA" Or fext = ".CDA" Then
+            If fext = ".cda" Or fext = ".Cda" Or fext = ".cDa" Or fext = ".cdA" Or fext = ".CDa" Or fext = ".cDA" Or fext = ".CdA" Or fext = ".CDA" Then
                 If Mid(infile, 8, 1) = "." Then
                     trackno = CInt(Mid(infile, 6, 2))
                 Else
                     trackno = CInt(Mid(infile, 9, 2))
                 End If
                 wavfilename = Replace(newfilename, fext, ".wav")
-                recodecmd = tempdirinfo & "\freaccmd " & "-e WAVE " & "-o """ & tempdirinfo & "\tempwav\" & wavfilename & """ " & "-cd " & driveletter.Text & " " & "-track " & trackno
+                recodecmd = """" & tempdirinfo & "\freaccmd"" " & "-e WAVE " & "-o """ & tempdirinfo & "\tempwav\" & wavfilename & """ " & "-cd " & driveletter.Text & " " & "-track " & trackno
             Else
                 wavfilename = Replace(newfilename, fext, ".mp3")
-                recodecmd = tempdirinfo & "\ffmpeg.exe -i " & """" & infile & """" & " -y -ab 256k " & """" & tempdirinfo & "\tempwav\" & wavfilename & """"
+                recodecmd = """" & tempdirinfo & "\ffmpeg.exe"" -i " & """" & infile & """" & " -y -ab 256k " & """" & tempdirinfo & "\tempwav\" & wavfilename & """"
             End If
             Return recodecmd
         End If
@@ -221,6 +224,7 @@ Partial Public Class Form1
     Private Sub splitcue_Click(sender As Object, e As EventArgs) Handles splitcue.Click
         Dim tempdirinfo As System.IO.DirectoryInfo
         Dim initwav As String
+        Dim repeat As Boolean = repeatall.Checked
         repeatall.Checked = False
         b = True
         initwav = Application.StartupPath
@@ -230,9 +234,9 @@ Partial Public Class Form1
         playlist.Refresh()
         tempdirinfo = New System.IO.DirectoryInfo(initwav & "\tempcue")
         If tempdirinfo.Exists And b Then
-            Shell("explorer " & initwav & "\tempcue", AppWinStyle.NormalFocus)
+            Shell("explorer """ & initwav & "\tempcue""", AppWinStyle.NormalFocus)
         End If
-        repeatall.Checked = True
+        repeatall.Checked = repeat
 
     End Sub
 
@@ -282,7 +286,7 @@ Partial Public Class Form1
         newfilename = fin.Name
         trackname = fin.Directory.FullName
 
-        If sourceDir Like "*/tempcue/*cue" Then
+        If sourceDir Like "*[\/]tempcue[\/]*cue" Then
             Exit Sub
         End If
         If Not fext = ".cue" And Not fext = ".Cue" And Not fext = ".cUe" And Not fext = ".cuE" And Not fext = ".CUe" And _
@@ -295,9 +299,9 @@ Partial Public Class Form1
         tempdirinfo = New System.IO.DirectoryInfo(initwav & "\tempcue")
 
         If Not tempdirinfo.Exists Then
-            initpath = initwav & "\maketempcue.bat"
+            initpath = Chr(34) & initwav & "\maketempcue.bat" & Chr(34)
         Else
-            initpath = initwav & "\inittempcue.bat"
+            initpath = Chr(34) & initwav & "\inittempcue.bat" & Chr(34)
         End If
         Shell(initpath, AppWinStyle.Hide, True)
 
@@ -328,10 +332,11 @@ Partial Public Class Form1
                             If txt Like "file*" Or txt Like "File*" Or txt Like "fIle*" Or txt Like "fiLe*" Or _
                                 txt Like "filE*" Or txt Like "FIle*" Or txt Like "FiLe*" Or txt Like "FilE*" Or _
                                 txt Like "fILe*" Or txt Like "fIlE*" Or txt Like "FiLE*" Or txt Like "FILe*" Or _
-                                txt Like "FiLE*" Or txt Like "FILE*" Or txt Like "FILE*" Then
+                                txt Like "fiLE*" Or txt Like "FILE*" Or txt Like "FIlE*" Or txt Like "fILE*" Then
                                 quotestart = InStr(1, txt, """", CompareMethod.Text)
                                 itrackend = InStr(quotestart + 1, txt, """", CompareMethod.Text)
-                                cueitem = txt.Substring(quotestart, itrackend - quotestart - 1)
+                                ' A name without quotes holds no space: it is the line's second word.
+                                If quotestart = 0 Then cueitem = Split(txt, " ")(1) Else cueitem = txt.Substring(quotestart, itrackend - quotestart - 1)
                                 spottrack = playlist.SelectedIndex
                                 playlist.Items(spottrack) = trackname & "\" & cueitem
                                 playlist.SelectedIndex = spottrack
@@ -349,7 +354,7 @@ Partial Public Class Form1
                                 End If
 
 
-                                If playlist.SelectedItem Like "*pureplayer\tempwav\*" Then
+                                If LCase(playlist.SelectedItem) Like "*pureplayer\tempwav\*" Then
                                     File.Move(playlist.SelectedItem, initwav & "\tempcue\tmp.wav")
                                     playlist.Items(spottrack) = initwav & "\tempcue\tmp.wav"
                                     playlist.SelectedIndex = spottrack
@@ -368,6 +373,8 @@ Partial Public Class Form1
                             End If
                         Next
                     Catch ex As Microsoft.VisualBasic.FileIO.MalformedLineException
+                        ' A line that the parser cannot split is kept as it stands.
+                        writer.WriteLine(MyReader.ErrorLine)
                     End Try
                 Loop
                 writer.Close()
@@ -384,7 +391,7 @@ Partial Public Class Form1
         mouse_event(&H4, 0, 0, 0, 0)
 
         'we are running this by 200 ms here to give file-system some time
-        initpath = initwav & "\cuesplit.bat"
+        initpath = Chr(34) & initwav & "\cuesplit.bat" & Chr(34)
         If Not showcmd.Checked Then
             Shell(initpath, AppWinStyle.Hide, False)
         Else
@@ -401,7 +408,7 @@ Partial Public Class Form1
             Stopplay()
             Exit Sub
         End If
-        initpath = initwav & "\delmy.bat """ & initwav & "\tempcue\tmp.*"""
+        initpath = """" & initwav & "\delmy.bat"" """ & initwav & "\tempcue\tmp.*"""
         If Not showcmd.Checked Then
             Shell(initpath, AppWinStyle.Hide, True)
         Else

@@ -149,13 +149,13 @@ Partial Public Class Form1
         detectcd()
         ' Seeds Rnd once per run.
         Randomize()
-        batbdel = mydir + "\delbd.bat"
+        batbdel = """" + mydir + "\delbd.bat"""
         ' Wait is True, so each cleanup batch file finishes before the next one runs and before
         ' playarg() loads files.
         Shell(batbdel, vbHide, True)
-        batbdel = mydir + "\deltempwav.bat"
+        batbdel = """" + mydir + "\deltempwav.bat"""
         Shell(batbdel, vbHide, True)
-        batbdel = mydir + "\deltempcue.bat"
+        batbdel = """" + mydir + "\deltempcue.bat"""
         Shell(batbdel, vbHide, True)
 
         ' This runs last, so the resets above cannot clear the entries loaded from start-up
@@ -165,6 +165,8 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Form1_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+        ' N, P and S typed into the drive letter box are the box's text.
+        If driveletter.Focused And (e.KeyCode = Keys.N Or e.KeyCode = Keys.P Or e.KeyCode = Keys.S) Then Exit Sub
         ' Next and Prior are the Page Down and Page Up keys.
         If e.KeyCode = Keys.N Or e.KeyCode = Keys.Next Or e.KeyCode = Keys.MediaNextTrack Then
             Button18_Click(Me, New EventArgs)

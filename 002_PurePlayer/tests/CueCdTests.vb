@@ -33,6 +33,18 @@ Public Class CueCdTests
     End Sub
 
     <Fact>
+    Public Sub CueReachedAfterAnotherEntryIsSplitTooWithItsFileUnquoted()
+        Ui.WorkDir()
+        Ui.Tone("album.flac", 1.5)
+        File.WriteAllLines("album.cue", {"FILE album.flac WAVE", "TRACK 01 AUDIO", "INDEX 01 00:00:00", "TRACK 02 AUDIO", "INDEX 01 00:01:00"})
+        Using f = Playing.Listed(Ui.Shown(New PurePlayer.Form1()), Ui.Tone("a.wav"), Path.GetFullPath("album.cue"))
+            f.playlist.SelectedIndex = 0
+            Dim seen = Playing.Started(f, AddressOf f.Button3.PerformClick, 3)
+            Assert.Equal({Path.GetFullPath("a.wav")}.Concat(Held("tempcue")), Playing.Players(seen))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MixedModeRipsTheDiscIntoTempAndPlaysItFromThere()
         Ui.WorkDir()
         Dim disc = {Ui.Tone("e:/Track01.wav", 0.5), Ui.Tone("e:/Track02.wav", 150)}
@@ -95,6 +107,22 @@ Public Class CueCdTests
             Assert.Equal({"Track02.wav", "Track01.wav"}, Playing.Players(seen).Select(AddressOf Path.GetFileName))
             Assert.Equal(New FileInfo("e:/Track02.cda").Length, New FileInfo(Playing.Players(seen)(0)).Length)
             f.Close()
+        End Using
+    End Sub
+
+    ''' <summary>Repeat All over entries that fail at once ends after a while (or the watchdog unchecks it at 60 s).</summary>
+    <Fact>
+    Public Sub CdEntriesWithoutADriveLetterStopPlayingUnderRepeatAll()
+        Ui.WorkDir()
+        Using f = Playing.Listed(Ui.Shown(New PurePlayer.Form1()), "e:\Track01.cda")
+            f.repeatall.Checked = True
+            f.playlist.SelectedIndex = 0
+            Dim clock = Diagnostics.Stopwatch.StartNew(), ended As New Threading.ManualResetEventSlim()
+            Threading.Tasks.Task.Run(Sub() If Not ended.Wait(60000) Then f.repeatall.Checked = False)
+            f.Button3.PerformClick()
+            ended.Set()
+            Assert.True(clock.Elapsed.TotalSeconds < 60)
+            Assert.Equal("Stopped", f.output.Text)
         End Using
     End Sub
 

@@ -8,8 +8,11 @@ Public Class PlayTests
 
     ''' <summary>Runs the start command, "stubs/start 002 ARGS", from the working folder.</summary>
     Private Shared Function Start(args As String) As Process
-        Dim command = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/start"))
-        Return Process.Start(New ProcessStartInfo(command, "002 " & args) With {.UseShellExecute = False})
+        Return Process.Start(New ProcessStartInfo(Stub("start"), "002 " & args) With {.UseShellExecute = False})
+    End Function
+
+    Private Shared Function Stub(name As String) As String
+        Return Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/" & name))
     End Function
 
     ''' <summary>Adds the players and scripts that start to seen until files files were played (or 30 s).</summary>
@@ -69,10 +72,40 @@ Public Class PlayTests
         Assert.Equal({"long.wav", "b.wav"}, Playing.Players(seen).Distinct())
     End Sub
 
+    ''' <summary>
+    ''' The program run from a copy of its folder named "PurePlayer": a cue sheet is still split
+    ''' and Stop still removes the copy that an accented name plays through.
+    ''' </summary>
     <Fact>
-    Public Sub PlayPlaysTheSelectedEntryThenTheOnesAfterIt()
+    Public Sub StartInAFolderNamedInCapitalsSplitsTheCueAndRemovesTheCopy()
+        Dim copy = Directory.CreateDirectory(Path.Combine(Ui.WorkDir(), "PurePlayer")).FullName
+        For Each x In Directory.GetFiles(Application.StartupPath)
+            File.Copy(x, Path.Combine(copy, Path.GetFileName(x)))
+        Next
+        Ui.Run(Stub("install"), copy)
+        Ui.Tone("album.flac", 1.5)
+        File.WriteAllLines("album.cue", {"FILE ""album.flac"" WAVE", "TRACK 01 AUDIO", "INDEX 01 00:00:00", "TRACK 02 AUDIO", "INDEX 01 00:01:00"})
+        Ui.Tone("Café.wav")
+        Dim program = Process.Start("mono", """" & copy & "/PurePlayer.exe"" album.cue Café.wav")
+        Dim seen As New List(Of String())
+        Try
+            Watch(seen, 3)
+            For i = 1 To 50
+                If Not File.Exists(copy & "/bd.wav") Then Exit For
+                Threading.Thread.Sleep(200)
+            Next
+            Assert.False(File.Exists(copy & "/bd.wav"))
+        Finally
+            EndAll(program)
+        End Try
+        Dim tracks = Directory.GetFiles(copy & "/tempcue").OrderBy(Function(x) x, StringComparer.Ordinal)
+        Assert.Equal(tracks.Concat({copy & "/bd.wav"}), Playing.Players(seen).Distinct())
+    End Sub
+
+    <Fact>
+    Public Sub PlayPlaysTheSelectedEntryThenTheOnesAfterItPassingOverAMissingOne()
         Ui.WorkDir()
-        Using f = Playing.Listed(Ui.Shown(New PurePlayer.Form1()), Ui.Tone("a.wav"), Ui.Tone("b.mp3"), Ui.Tone("c.ogg"), Ui.Tone("d.ape"))
+        Using f = Playing.Listed(Ui.Shown(New PurePlayer.Form1()), Ui.Tone("a.wav"), Ui.Tone("b.mp3"), Path.GetFullPath("gone.wav"), Ui.Tone("c.ogg"), Ui.Tone("d.ape"))
             f.playlist.SelectedIndex = 1
             Dim seen = Playing.Started(f, AddressOf f.Button3.PerformClick)
             Assert.Equal({"b.mp3", "c.ogg", "d.wav"}, Playing.Players(seen).Select(AddressOf Path.GetFileName))
