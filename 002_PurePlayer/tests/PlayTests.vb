@@ -74,7 +74,7 @@ Public Class PlayTests
 
     ''' <summary>
     ''' The program run from a copy of its folder named "PurePlayer": a cue sheet is still split
-    ''' and Stop still removes the copy that an accented name plays through.
+    ''' and the end of playing still removes the copy that an accented name plays through.
     ''' </summary>
     <Fact>
     Public Sub StartInAFolderNamedInCapitalsSplitsTheCueAndRemovesTheCopy()
