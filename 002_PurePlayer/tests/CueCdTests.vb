@@ -35,9 +35,7 @@ Public Class CueCdTests
     <Fact>
     Public Sub CueReachedAfterAnotherEntryIsSplitTooWithItsFileUnquoted()
         Ui.WorkDir()
-        Ui.Tone("album.flac", 1.5)
-        File.WriteAllLines("album.cue", {"FILE album.flac WAVE", "TRACK 01 AUDIO", "INDEX 01 00:00:00", "TRACK 02 AUDIO", "INDEX 01 00:01:00"})
-        Using f = Playing.Listed(Ui.Shown(New PurePlayer.Form1()), Ui.Tone("a.wav"), Path.GetFullPath("album.cue"))
+        Using f = Playing.Listed(Ui.Shown(New PurePlayer.Form1()), Ui.Tone("a.wav"), Playing.Album("FILE album.flac WAVE"))
             f.playlist.SelectedIndex = 0
             Dim seen = Playing.Started(f, AddressOf f.Button3.PerformClick, 3)
             Assert.Equal({Path.GetFullPath("a.wav")}.Concat(Held("tempcue")), Playing.Players(seen))

@@ -83,8 +83,7 @@ Public Class PlayTests
             File.Copy(x, Path.Combine(copy, Path.GetFileName(x)))
         Next
         Ui.Run(Stub("install"), copy)
-        Ui.Tone("album.flac", 1.5)
-        File.WriteAllLines("album.cue", {"FILE ""album.flac"" WAVE", "TRACK 01 AUDIO", "INDEX 01 00:00:00", "TRACK 02 AUDIO", "INDEX 01 00:01:00"})
+        Playing.Album("FILE ""album.flac"" WAVE")
         Ui.Tone("Café.wav")
         Dim program = Process.Start("mono", """" & copy & "/PurePlayer.exe"" album.cue Café.wav")
         Dim seen As New List(Of String())

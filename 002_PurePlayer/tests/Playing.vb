@@ -71,6 +71,13 @@ Public Module Playing
         Raise(f, "OnKeyDown", New KeyEventArgs(k))
     End Sub
 
+    ''' <summary>Makes album.flac (1.5 s) and album.cue, which splits it into two tracks; returns the cue's path.</summary>
+    Public Function Album(fileLine As String) As String
+        Ui.Tone("album.flac", 1.5)
+        File.WriteAllLines("album.cue", {fileLine, "TRACK 01 AUDIO", "INDEX 01 00:00:00", "TRACK 02 AUDIO", "INDEX 01 00:01:00"})
+        Return Path.GetFullPath("album.cue")
+    End Function
+
     ''' <summary>Adds the files to the list, as a saved playlist or the command line would.</summary>
     Public Function Listed(f As PurePlayer.Form1, ParamArray files() As String) As PurePlayer.Form1
         For Each x In files
