@@ -512,10 +512,7 @@ done:
 
     End Sub
 
-    ''' <summary>
-    ''' Despite its name, this runs on double-click.
-    ''' </summary>
-    Private Sub playlist_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles playlist.DoubleClick
+    Private Sub playlist_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles playlist.DoubleClick
         play()
     End Sub
 

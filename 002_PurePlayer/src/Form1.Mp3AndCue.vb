@@ -532,7 +532,7 @@ notoverwrite:
 
     End Sub
 
-    Private Sub playlist_SelectedIndexChanged_1(sender As Object, e As EventArgs) Handles playlist.SelectedIndexChanged
+    Private Sub playlist_SelectedIndexChanged(sender As Object, e As EventArgs) Handles playlist.SelectedIndexChanged
 
     End Sub
 

@@ -305,9 +305,9 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Despite its name, this runs on DoubleClick. It repaints the list before play() runs.
+    ''' It repaints the list before play() runs.
     ''' </summary>
-    Private Sub playlist_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles playlist.DoubleClick
+    Private Sub playlist_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles playlist.DoubleClick
         playlist.Refresh()
         play()
     End Sub
