@@ -28,7 +28,7 @@ Public Class Form1
         ' Shell with Wait=True blocks until the script exits, so the form is hidden for as long as
         ' the script runs.
         Me.Visible() = False
-        Dim Handle As Long = Shell(par, AppWinStyle.NormalFocus, True)
+        Shell(par, AppWinStyle.NormalFocus, True)
 done:
         Me.Visible() = True
     End Sub
@@ -134,22 +134,22 @@ done:
     Private Sub Stopplay()
         Dim par As String
         par = "TASKKILL /F /IM " & """pureplayer.bat " & """"
-        Dim Handle As Integer = Shell(par, AppWinStyle.MinimizedNoFocus, True)
+        Shell(par, AppWinStyle.MinimizedNoFocus, True)
         par = "TASKKILL /F /IM " & """playcdall.bat " & """"
-        Handle = Shell(par, AppWinStyle.MinimizedNoFocus, True)
+        Shell(par, AppWinStyle.MinimizedNoFocus, True)
 
         par = "TASKKILL /F /IM " & """ripallcd.bat " & """"
-        Handle = Shell(par, AppWinStyle.MinimizedNoFocus, True)
+        Shell(par, AppWinStyle.MinimizedNoFocus, True)
 
         par = "TASKKILL /F /IM " & """playcdtrack.bat " & """"
-        Handle = Shell(par, AppWinStyle.MinimizedNoFocus, True)
+        Shell(par, AppWinStyle.MinimizedNoFocus, True)
 
         par = "TASKKILL /F /IM " & """play.exe " & """"
-        Handle = Shell(par, AppWinStyle.MinimizedNoFocus, True)
+        Shell(par, AppWinStyle.MinimizedNoFocus, True)
         par = "TASKKILL /F /IM " & """freaccmd.exe " & """"
-        Handle = Shell(par, AppWinStyle.MinimizedNoFocus, True)
+        Shell(par, AppWinStyle.MinimizedNoFocus, True)
         par = "TASKKILL /F /IM " & """MAC.exe " & """"
-        Handle = Shell(par, AppWinStyle.MinimizedNoFocus, True)
+        Shell(par, AppWinStyle.MinimizedNoFocus, True)
     End Sub
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
@@ -174,7 +174,7 @@ done:
         Me.Visible() = False
 
         ' This blocks until every track has been ripped.
-        Dim Handle As Integer = Shell(par, AppWinStyle.NormalFocus, True)
+        Shell(par, AppWinStyle.NormalFocus, True)
 
         ' The script leaves a file named "rip" in the program folder when ripping went ahead.
         ' Without it, nothing is queued and the form returns.
@@ -207,7 +207,7 @@ done:
             playlist.SelectedIndex = ripped
             selitem = playlist.SelectedItem
             par = """" & appdir & "\pureplayer.bat"" """ & selitem & """"
-            Handle = Shell(par, AppWinStyle.NormalFocus, True)
+            Shell(par, AppWinStyle.NormalFocus, True)
 
             ' The loop goes on only while a file named "chk" exists in the program folder after
             ' the player returns. Its absence stops playback.
@@ -242,7 +242,7 @@ done:
         ' Only the first track is ripped while blocking, so playback can start quickly.
         par = """" & appdir & "\ripfirsttrack.bat"" " & driveletter.Text
         Me.Visible() = False
-        Dim Handle As Integer = Shell(par, AppWinStyle.NormalFocus, True)
+        Shell(par, AppWinStyle.NormalFocus, True)
 
         If Dir(appdir & "\rip") = "" Then
             Me.Visible() = True
@@ -251,7 +251,7 @@ done:
 
         par = """" & appdir & "\ripresttracks.bat"" " & driveletter.Text
         ' Wait=False lets the remaining tracks rip in the background while this loop plays.
-        Handle = Shell(par, AppWinStyle.NormalNoFocus, False)
+        Shell(par, AppWinStyle.NormalNoFocus, False)
 
         Dim di As New IO.DirectoryInfo(appdir & "\temp\")
         Dim aryFi As IO.FileInfo() = di.GetFiles()
@@ -277,7 +277,7 @@ done:
             playlist.SelectedIndex = ripped
             selitem = playlist.SelectedItem
             par = """" & appdir & "\pureplayer.bat"" """ & selitem & """"
-            Handle = Shell(par, AppWinStyle.NormalFocus, True)
+            Shell(par, AppWinStyle.NormalFocus, True)
             If Dir(appdir & "\chk") <> "" Then
                 todo = 0
             Else
@@ -302,8 +302,6 @@ done:
 
 
     Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
-        Dim dir As String
-        dir = Application.StartupPath
         Dim fbd As FolderBrowserDialog = New FolderBrowserDialog()
         With fbd
             .RootFolder = Environment.SpecialFolder.MyComputer
@@ -374,8 +372,6 @@ done:
     End Sub
 
     Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
-        Dim dir As String
-        dir = Application.StartupPath
         Using fd As OpenFileDialog = New OpenFileDialog()
             fd.Filter = "All files (*.*)|*.*"
             fd.Title = "Select File"
@@ -430,7 +426,7 @@ done:
         dir = Application.StartupPath
         par = "notepad " & """" & dir & "\readme.txt"""
         ' Wait=True blocks the form until Notepad is closed.
-        Dim Handle As Integer = Shell(par, AppWinStyle.NormalFocus, True)
+        Shell(par, AppWinStyle.NormalFocus, True)
     End Sub
 
     Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click
@@ -529,7 +525,6 @@ done:
         Dim item As String
         Dim appdir As String
         Dim par As String
-        Dim Handle As Long
 
         If playlist.SelectedItems.Count <> 1 Then
             MsgBox("Please select one file to play")
@@ -595,7 +590,7 @@ done:
                 ' CInt("01") = 1 is passed to the script as the track number.
                 int_chk2 = CInt(item)
                 par = """" & appdir & "\playcdtrack.bat"" " & driveletter.Text & " " & int_chk2
-                Handle = Shell(par, AppWinStyle.NormalFocus, True)
+                Shell(par, AppWinStyle.NormalFocus, True)
 
                 If Dir(appdir & "\chk") <> "" Then
                     int_chk = 0
@@ -641,7 +636,7 @@ done:
                     Me.Visible() = True
                     Exit Sub
                 End If
-                Handle = Shell(par, AppWinStyle.NormalFocus, True)
+                Shell(par, AppWinStyle.NormalFocus, True)
 
                 If Dir(appdir & "\chk") <> "" Then
                     int_chk = 0

@@ -13,9 +13,7 @@ Partial Public Class Form1
 
         Dim F As String, d, d2, track As String
         Dim HH As System.IO.FileInfo
-        Dim FSO As System.IO.FileInfo
         Dim D3 As System.IO.DirectoryInfo
-        Dim sourceBefore As String
         Dim targetAfter As String
         Dim execpath As String
 
@@ -225,18 +223,14 @@ quitting1:
     Private Sub toflac_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles toflac.Click
 
         Dim F As String, d, d2, track3 As String
-        Dim HH As System.IO.FileInfo
-        Dim cont As String
 
         Dim d3 As String
         Dim HH3 As System.IO.FileInfo
         Dim D1 As System.IO.DirectoryInfo
-        Dim FSO As System.IO.FileInfo
         Dim tempDir As System.IO.DirectoryInfo
         Dim targetAfter As String
         Dim execpath As String
 
-        cont = "0"
         ' Repeat is turned off for the run, and put back as it was at the end.
         Dim repeat As Boolean = repeatall.Checked
         repeatall.Checked = False
@@ -456,7 +450,7 @@ quitting:
         c = input
         FSO0 = My.Computer.FileSystem.GetFileInfo(c)
 
-        Dim d0, d1, d2, d3 As String
+        Dim d0, d1 As String
         d0 = FSO0.Extension
         c1 = FSO0.Name
 

@@ -212,8 +212,6 @@ Partial Public Class Form1
         Dim filenames As New ArrayList
         Dim counter As Integer = 0
         Dim obj As Object
-        Dim newpath As String
-        newpath = Application.StartupPath
 
         folderpicker = New FolderBrowserDialog
         With folderpicker

@@ -4,7 +4,6 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     Private Sub tomp3_Click(sender As Object, e As EventArgs) Handles tomp3.Click
-        Dim cdtrack As String = "0"
         Dim recodecmd As String
         Dim tempDir As System.IO.DirectoryInfo
         Dim tempdirinfo As System.IO.DirectoryInfo
@@ -79,8 +78,8 @@ Partial Public Class Form1
             If check_track(trackno) = 1 Then
 
                 If File.Exists(f) Then
-                    File.Copy(f, initwav & "\bd" & CStr(trackno) & fext, True)
-                    f = initwav & "\bd" & CStr(trackno) & fext
+                    File.Copy(f, initwav & "\bd" & trackno & fext, True)
+                    f = initwav & "\bd" & trackno & fext
                     bdtrack = f
                 End If
                 output.Refresh()
@@ -98,7 +97,7 @@ Partial Public Class Form1
 
             initpath = recodemp3(f)
 
-            output.Text = "Processing track " & CStr(trackno + 1) & "..."
+            output.Text = "Processing track " & (trackno + 1) & "..."
             Me.output.Refresh()
             Application.DoEvents()
             mouse_event(&H4, 0, 0, 0, 0)
@@ -121,7 +120,7 @@ Partial Public Class Form1
             End If
             If File.Exists(initwav & "\tempwav\" & Replace(newfilename, fext, ".wav")) Then
                 initpath = recodemp3(initwav & "\tempwav\" & Replace(newfilename, fext, ".wav"))
-                output.Text = "Processing track " & CStr(trackno + 1) & "..."
+                output.Text = "Processing track " & (trackno + 1) & "..."
                 Me.output.Refresh()
                 Application.DoEvents()
                 mouse_event(&H4, 0, 0, 0, 0)
@@ -243,14 +242,12 @@ Partial Public Class Form1
     Private Sub cuesplit()
 
         Dim tracks() As String
-        Dim cdtrack As String = "0"
         Dim sourceDir As String
         Dim initpath As String
         Dim tempdirinfo As System.IO.DirectoryInfo
         Dim itrackend As Integer
         Dim fin As System.IO.FileInfo
         Dim fext As String
-        Dim newfilename As String
         Dim mydialog As New SaveFileDialog()
         Dim dialog As System.Windows.Forms.FolderBrowserDialog
         Dim counttrack As Integer
@@ -283,7 +280,6 @@ Partial Public Class Form1
 
         fin = My.Computer.FileSystem.GetFileInfo(sourceDir)
         fext = fin.Extension
-        newfilename = fin.Name
         trackname = fin.Directory.FullName
 
         If sourceDir Like "*[\/]tempcue[\/]*cue" Then
@@ -452,7 +448,7 @@ notoverwrite:
 
     End Sub
 
-    Private Function myreplace(ByVal strin As String) As Object
+    Private Function myreplace(ByVal strin As String) As String
         'strip the following chars
         Dim str As String
         str = Replace(strin, "\", "")
@@ -473,10 +469,8 @@ notoverwrite:
         Dim counttrack As Integer
         Dim collection As New ArrayList()
         Dim dialog As FolderBrowserDialog
-        Dim init As String
 
         counttrack = 0
-        init = Application.StartupPath
 
         dialog = New FolderBrowserDialog()
         With dialog

@@ -103,7 +103,7 @@ Partial Public Class Form1
                 ' Repeat-all is switched off while cuesplit runs and put back to its earlier state
                 ' afterwards.
                 didrepeat = repeatall.Checked
-                repeatall.Checked = 0
+                repeatall.Checked = False
                 pl = playlist.SelectedIndex
                 cuesplit()
 
@@ -203,7 +203,7 @@ Partial Public Class Form1
                 Else
                     fullname = Mid(fullname, 12, 2)
                 End If
-                track = (fullname)
+                track = fullname
                 If usewasapi.Checked Then
                     wasapi = 1
                 Else
@@ -590,7 +590,6 @@ out:
         Dim howmanysel As Integer
         Dim Str As Integer
         Dim info As System.IO.FileInfo
-        Dim shortname As String
         Dim ext As String
         Dim home As String
 
@@ -611,7 +610,6 @@ out:
             allpath = playlist.Items(Str)
             info = My.Computer.FileSystem.GetFileInfo(allpath)
             ext = info.Extension
-            shortname = info.Name
             If ext = ".cue" Or ext = ".Cue" Or ext = ".cUe" Or ext = ".cuE" Or ext = ".CUe" Or ext = ".CuE" Or ext = ".cUE" Or ext = ".CUE" Then
                 MsgBox("Cue files not allowed")
                 playlist.ClearSelected()

@@ -166,13 +166,11 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub check_playlist()
         Dim counter As Integer = 0
-        Dim p As String
         While counter <= (playlist.Items.Count - 1)
             ' Clearing first leaves one item selected, so SelectedItem, which check_track(-1)
             ' reads, is the entry at counter.
             playlist.ClearSelected()
             playlist.SelectedIndex = counter
-            p = playlist.SelectedItem
             If check_track(-1) = 2 Then
                 playlist.Items.Remove(playlist.SelectedItem)
                 playlist.Refresh()
@@ -189,7 +187,6 @@ Partial Public Class Form1
     ''' dropped right after being added.
     ''' </summary>
     Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
-        Dim currentDir As String = Application.StartupPath
         Using myopenfiledialog As New OpenFileDialog
             myopenfiledialog.Filter = "All files (*.*)|*.*"
             myopenfiledialog.Title = "Select File"
@@ -237,7 +234,7 @@ Partial Public Class Form1
         ' The quotes keep a path with spaces as a single argument to notepad.
         currentDir = "notepad " & Chr(34) & currentDir & "\readme.txt" & Chr(34)
         ' With Wait set to True, this blocks the form until Notepad is closed.
-        Dim result As Integer = Shell(currentDir, AppWinStyle.NormalFocus, True)
+        Shell(currentDir, AppWinStyle.NormalFocus, True)
     End Sub
 
     Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click

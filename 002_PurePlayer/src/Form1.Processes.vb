@@ -88,8 +88,6 @@ Or myProcess.ProcessName = "mppdec *32" Or myProcess.ProcessName = "mppdec.exe" 
         Dim myProcess As Process
         Dim myProcesses() As Process
 
-        Dim path As String = Application.StartupPath
-
 
         Me.b = False
         myProcesses = Process.GetProcesses()
