@@ -63,8 +63,6 @@ Partial Public Class Form1
         ' &H4 is the Win32 left-button-up flag, sent right after focus moves to the label.
         mouse_event(&H4, 0, 0, 0, 0)
 
-        Dim lowesti As Integer = 99999
-
         For Each i In playlist.SelectedIndices
 
             track = playlist.Items(i)
@@ -155,9 +153,6 @@ Partial Public Class Form1
 
 
 nextrack:
-            If i < lowesti Then
-                lowesti = i
-            End If
 
         Next
 
@@ -278,8 +273,6 @@ quitting1:
 
         output.Focus()
         mouse_event(&H4, 0, 0, 0, 0)
-
-        Dim lowesti As Integer = 99999
 
         For Each i In playlist.SelectedIndices
 
@@ -405,9 +398,6 @@ quitting1:
             playlist.Refresh()
 
 nextrack:
-            If i < lowesti Then
-                lowesti = i
-            End If
 
         Next
 

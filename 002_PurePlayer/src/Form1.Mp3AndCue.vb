@@ -57,8 +57,6 @@ Partial Public Class Form1
         mouse_event(&H4, 0, 0, 0, 0)
 
 
-        Dim lastrackno As Integer = 99999
-
         For Each trackno In playlist.SelectedIndices
             f = playlist.Items(trackno)
             If Not File.Exists(f) Then
@@ -154,9 +152,6 @@ Partial Public Class Form1
             End If
 
             playlist.Refresh()
-            If (trackno < lastrackno) Then
-                lastrackno = trackno
-            End If
         Next
         playlist.ClearSelected()
         playlist.Refresh()
