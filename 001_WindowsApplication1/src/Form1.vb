@@ -519,7 +519,7 @@ done:
     ''' </summary>
     Private Sub play()
 
-        Dim int_chk, int_chk2, istart, iend, SelectedIndex As Integer
+        Dim int_chk, track, istart, iend, SelectedIndex As Integer
         Dim i_playwait As Integer = 5000
         Dim file_Ext As String
         Dim item As String
@@ -588,8 +588,8 @@ done:
                     item = Mid(item, 9, 2)
                 End If
                 ' CInt("01") = 1 is passed to the script as the track number.
-                int_chk2 = CInt(item)
-                par = """" & appdir & "\playcdtrack.bat"" " & driveletter.Text & " " & int_chk2
+                track = CInt(item)
+                par = """" & appdir & "\playcdtrack.bat"" " & driveletter.Text & " " & track
                 Shell(par, AppWinStyle.NormalFocus, True)
 
                 If Dir(appdir & "\chk") <> "" Then

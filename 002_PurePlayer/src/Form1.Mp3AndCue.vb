@@ -4,7 +4,7 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     Private Sub tomp3_Click(sender As Object, e As EventArgs) Handles tomp3.Click
-        Dim recodecmd As String
+        Dim mp3name As String
         Dim tempDir As System.IO.DirectoryInfo
         Dim tempdirinfo As System.IO.DirectoryInfo
         Dim fin As System.IO.FileInfo
@@ -91,7 +91,7 @@ Partial Public Class Form1
             fext = fin.Extension
             newfilename = fin.Name
 
-            recodecmd = Replace(newfilename, fext, ".mp3")
+            mp3name = Replace(newfilename, fext, ".mp3")
 
             initpath = recodemp3(f)
 
@@ -146,8 +146,8 @@ Partial Public Class Form1
                     Exit For
                 End If
             End If
-            If File.Exists(initwav & "\tempwav\" & recodecmd) Then
-                playlist.Items(trackno) = initwav & "\tempwav\" & recodecmd
+            If File.Exists(initwav & "\tempwav\" & mp3name) Then
+                playlist.Items(trackno) = initwav & "\tempwav\" & mp3name
                 playlist.SelectedIndex = trackno
             End If
 
@@ -170,13 +170,13 @@ Partial Public Class Form1
         Dim fext As String
         Dim recodecmd As String
         Dim wavfilename As String
-        Dim tempdirinfo As String
+        Dim execpath As String
         Dim infile As String
         Dim trackno As Integer
         Dim newfilename As String
 
 
-        tempdirinfo = Application.StartupPath
+        execpath = Application.StartupPath
 
         If input = "" Then
             Return ""
@@ -191,8 +191,8 @@ Partial Public Class Form1
         If fext = ".mp3" Or fext = ".Mp3" Or fext = ".mP3" Or fext = ".MP3" Then
 
             wavfilename = Replace(newfilename, fext, ".mp3")
-            File.Copy(infile, tempdirinfo & "\tempwav\" & wavfilename, True)
-            recodecmd = """" & tempdirinfo & "\dummy.bat"""
+            File.Copy(infile, execpath & "\tempwav\" & wavfilename, True)
+            recodecmd = """" & execpath & "\dummy.bat"""
 
             Return recodecmd
 
@@ -205,10 +205,10 @@ Partial Public Class Form1
                     trackno = CInt(Mid(infile, 9, 2))
                 End If
                 wavfilename = Replace(newfilename, fext, ".wav")
-                recodecmd = """" & tempdirinfo & "\freaccmd"" " & "-e WAVE " & "-o """ & tempdirinfo & "\tempwav\" & wavfilename & """ " & "-cd " & driveletter.Text & " " & "-track " & trackno
+                recodecmd = """" & execpath & "\freaccmd"" " & "-e WAVE " & "-o """ & execpath & "\tempwav\" & wavfilename & """ " & "-cd " & driveletter.Text & " " & "-track " & trackno
             Else
                 wavfilename = Replace(newfilename, fext, ".mp3")
-                recodecmd = """" & tempdirinfo & "\ffmpeg.exe"" -i " & """" & infile & """" & " -y -ab 256k " & """" & tempdirinfo & "\tempwav\" & wavfilename & """"
+                recodecmd = """" & execpath & "\ffmpeg.exe"" -i " & """" & infile & """" & " -y -ab 256k " & """" & execpath & "\tempwav\" & wavfilename & """"
             End If
             Return recodecmd
         End If
@@ -237,7 +237,7 @@ Partial Public Class Form1
     Private Sub cuesplit()
 
         Dim tracks() As String
-        Dim sourceDir As String
+        Dim cuefile As String
         Dim initpath As String
         Dim tempdirinfo As System.IO.DirectoryInfo
         Dim itrackend As Integer
@@ -247,8 +247,8 @@ Partial Public Class Form1
         Dim dialog As System.Windows.Forms.FolderBrowserDialog
         Dim counttrack As Integer
         Dim txt As String
-        Dim fileReader As System.IO.Stream
-        Dim trackname As String
+        Dim cuestream As System.IO.Stream
+        Dim cuefolder As String
         Dim trackitem As Object
         Dim initwav As String
         Dim quotestart As Integer
@@ -268,16 +268,16 @@ Partial Public Class Form1
             Exit Sub
         End If
 
-        sourceDir = playlist.SelectedItem
-        If Not File.Exists(sourceDir) Then
+        cuefile = playlist.SelectedItem
+        If Not File.Exists(cuefile) Then
             Exit Sub
         End If
 
-        fin = My.Computer.FileSystem.GetFileInfo(sourceDir)
+        fin = My.Computer.FileSystem.GetFileInfo(cuefile)
         fext = fin.Extension
-        trackname = fin.Directory.FullName
+        cuefolder = fin.Directory.FullName
 
-        If sourceDir Like "*[\/]tempcue[\/]*cue" Then
+        If cuefile Like "*[\/]tempcue[\/]*cue" Then
             Exit Sub
         End If
         If Not fext = ".cue" And Not fext = ".Cue" And Not fext = ".cUe" And Not fext = ".cuE" And Not fext = ".CUe" And _
@@ -304,7 +304,7 @@ Partial Public Class Form1
         b = True
 
         Using MyReader As New Microsoft.VisualBasic.FileIO.TextFieldParser _
-            (sourceDir)
+            (cuefile)
 
             MyReader.TextFieldType = FileIO.FieldType.Delimited
             MyReader.SetDelimiters("*")
@@ -314,8 +314,8 @@ Partial Public Class Form1
             mydialog.FilterIndex = 2
             mydialog.RestoreDirectory = True
             mydialog.FileName = initwav & "\tempcue\tmp.cue"
-            fileReader = mydialog.OpenFile()
-            Using writer As New IO.StreamWriter(fileReader)
+            cuestream = mydialog.OpenFile()
+            Using writer As New IO.StreamWriter(cuestream)
                 Do While Not MyReader.EndOfData
                     Try
                         tracks = MyReader.ReadFields()
@@ -329,9 +329,9 @@ Partial Public Class Form1
                                 ' A name without quotes holds no space: it is the line's second word.
                                 If quotestart = 0 Then cueitem = Split(txt, " ")(1) Else cueitem = txt.Substring(quotestart, itrackend - quotestart - 1)
                                 spottrack = playlist.SelectedIndex
-                                playlist.Items(spottrack) = trackname & "\" & cueitem
+                                playlist.Items(spottrack) = cuefolder & "\" & cueitem
                                 playlist.SelectedIndex = spottrack
-                                If Not File.Exists(trackname & "\" & cueitem) Then
+                                If Not File.Exists(cuefolder & "\" & cueitem) Then
                                     Exit Sub
                                 End If
 

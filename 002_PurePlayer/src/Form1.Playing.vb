@@ -17,7 +17,7 @@ Partial Public Class Form1
         Dim folder As String
         Dim checkSs, checkEs As DateTime
         Dim checkSstring As String
-        Dim dumb As Integer
+        Dim waitsum As Integer
         Dim checkEstring As String
         Dim checksum As Integer
         Dim lastsum As Integer
@@ -32,11 +32,11 @@ Partial Public Class Form1
         Dim info As System.IO.FileInfo
         Dim ext As String
         Dim shortname As String
-        Dim hwm As String
+        Dim command As String
         Dim pl As Integer
         Dim lop As Integer
         Dim track As Integer
-        Dim repeat As Boolean
+        Dim b1 As Boolean
 
 
         If playlist.SelectedItems.Count <> 1 Then
@@ -74,9 +74,9 @@ Partial Public Class Form1
         output.Refresh()
         ' The value of b is saved and restored around Stopplay so it is the same after the call as
         ' before it.
-        repeat = b
+        b1 = b
         Stopplay()
-        b = repeat
+        b = b1
         output.Text = "Processing..."
         Me.Text = shortname
         output.Refresh()
@@ -211,7 +211,7 @@ Partial Public Class Form1
                 End If
                 ' The script gets the drive letter, the track number and 1 or 0 for the WASAPI
                 ' box.
-                hwm = Chr(34) & folder & "\playcdtrack.bat" & Chr(34) & " " & driveletter.Text & " " & track & " " & wasapi
+                command = Chr(34) & folder & "\playcdtrack.bat" & Chr(34) & " " & driveletter.Text & " " & track & " " & wasapi
             Else
 
                 bdtrack = "123"
@@ -242,7 +242,7 @@ Partial Public Class Form1
 
                 ' The paths are wrapped in quote marks so a path with spaces stays one script
                 ' argument.
-                hwm = Chr(34) & folder & "\pureplayer.bat" & Chr(34) & " " & Chr(34) & fullname & Chr(34) & " " & wasapi
+                command = Chr(34) & folder & "\pureplayer.bat" & Chr(34) & " " & Chr(34) & fullname & Chr(34) & " " & wasapi
 
                 If Dir(fullname) = "" Then
                     output.Text = "No dir found"
@@ -255,10 +255,10 @@ Partial Public Class Form1
             mouse_event(&H4, 0, 0, 0, 0)
 
             If showcmd.Checked = False Then
-                Shell(hwm, AppWinStyle.Hide)
+                Shell(command, AppWinStyle.Hide)
 
             Else
-                Shell(hwm, AppWinStyle.NormalNoFocus)
+                Shell(command, AppWinStyle.NormalNoFocus)
             End If
 
             Sleep(200)
@@ -298,11 +298,11 @@ checklop:
             checkSstring = checkSstring & DateTime.Now.Hour
             checkSstring = checkSstring & DateTime.Now.Minute
             checkSstring = checkSstring & DateTime.Now.Second
-            dumb = checkSstring
+            waitsum = checkSstring
 
             ' A wait that ends under 3 stamp units after lastsum counts as a retry and goes back
             ' to polling.
-            If (dumb - lastsum) < 3 Then
+            If (waitsum - lastsum) < 3 Then
                 lop = lop + 1
                 GoTo checklop
             End If
@@ -588,10 +588,10 @@ out:
         Dim folder As String
         Dim allpath As String
         Dim howmanysel As Integer
-        Dim Str As Integer
+        Dim i As Integer
         Dim info As System.IO.FileInfo
         Dim ext As String
-        Dim home As String
+        Dim command As String
 
         folder = Application.StartupPath
 
@@ -603,11 +603,11 @@ out:
             Exit Sub
         End If
 
-        home = Chr(34) & folder & "\maketempwav.bat" & Chr(34)
-        Shell(home, AppWinStyle.Hide, True)
+        command = Chr(34) & folder & "\maketempwav.bat" & Chr(34)
+        Shell(command, AppWinStyle.Hide, True)
 
-        For Each Str In playlist.SelectedIndices
-            allpath = playlist.Items(Str)
+        For Each i In playlist.SelectedIndices
+            allpath = playlist.Items(i)
             info = My.Computer.FileSystem.GetFileInfo(allpath)
             ext = info.Extension
             If ext = ".cue" Or ext = ".Cue" Or ext = ".cUe" Or ext = ".cuE" Or ext = ".CUe" Or ext = ".CuE" Or ext = ".cUE" Or ext = ".CUE" Then
@@ -664,17 +664,17 @@ out:
             doit = Chr(34) & folder & "\dummy.bat" & Chr(34)
 
         ElseIf ext = ".cda" Or ext = ".Cda" Or ext = ".cDa" Or ext = ".cdA" Or ext = ".CDa" Or ext = ".cDA" Or ext = ".CdA" Or ext = ".CDA" Then
-            Dim finda As Integer
+            Dim track As Integer
             ' For "d:\Track01.cda" the 8th character is "k", so characters 9 and 10 give track
             ' "01".
             If Mid(allpath, 8, 1) = "." Then
-                finda = Mid(allpath, 6, 2)
+                track = Mid(allpath, 6, 2)
 
             Else
-                finda = Mid(allpath, 9, 2)
+                track = Mid(allpath, 9, 2)
 
             End If
-            doit = Chr(34) & folder & "\freaccmd" & Chr(34) & " -e WAVE -o " & Chr(34) & folder & "\tempwav\" & newname & Chr(34) & " -cd " & driveletter.Text & " -track " & finda
+            doit = Chr(34) & folder & "\freaccmd" & Chr(34) & " -e WAVE -o " & Chr(34) & folder & "\tempwav\" & newname & Chr(34) & " -cd " & driveletter.Text & " -track " & track
         ElseIf ext = ".ape" Or ext = ".Ape" Or ext = ".aPe" Or ext = ".apE" Or ext = ".APe" Or ext = ".aPE" Or ext = ".ApE" Or ext = ".APE" Then
             doit = Chr(34) & folder & "\MAC.exe" & Chr(34) & " " & Chr(34) & allpath & Chr(34) & " " & Chr(34) & folder & "\tempwav\" & newname & Chr(34) & " -d"
         ElseIf ext = ".mpc" Or ext = ".Mpc" Or ext = ".mPc" Or ext = ".mpC" Or ext = ".MPc" Or ext = ".mPC" Or ext = ".MpC" Or ext = ".MPC" Then
@@ -692,8 +692,8 @@ out:
 
 
     Private Sub towav_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles towav.Click
-        Dim dump As String
-        Dim dump2 As System.IO.DirectoryInfo
+        Dim command As String
+        Dim tempDir As System.IO.DirectoryInfo
         Dim folder As String
 
         Dim repeat As Boolean = repeatall.Checked
@@ -705,11 +705,11 @@ out:
         to_wav()
         playlist.ClearSelected()
         playlist.Refresh()
-        dump2 = New DirectoryInfo(folder & "\tempwav")
+        tempDir = New DirectoryInfo(folder & "\tempwav")
         ' Explorer opens the output folder only when it exists and b is still True after to_wav.
-        If dump2.Exists And b = True Then
-            dump = "explorer " & Chr(34) & folder & "\tempwav" & Chr(34)
-            Shell(dump, vbNormalFocus, False)
+        If tempDir.Exists And b = True Then
+            command = "explorer " & Chr(34) & folder & "\tempwav" & Chr(34)
+            Shell(command, vbNormalFocus, False)
         End If
 
         ' Repeat-all is put back as it was before the conversion.
